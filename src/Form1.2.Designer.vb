@@ -1,0 +1,63 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Markierte_Elemente As System.Windows.Forms.ListBox
+    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+    Friend WithEvents MenuStrip2 As System.Windows.Forms.MenuStrip
+    Friend WithEvents DateiMenue As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DateiLadenMenue As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DateiSpeichernMenue As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents AblaufWeiter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AblaufStoppen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents btEinfügen As System.Windows.Forms.Button
+    Friend WithEvents btKopieren As System.Windows.Forms.Button
+    Friend WithEvents btzeilenergebnis As System.Windows.Forms.Button
+    Friend WithEvents ListBoxparametertyp As System.Windows.Forms.ListBox
+    Friend WithEvents listboxparameter As System.Windows.Forms.ListBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents btParameterauswahl As System.Windows.Forms.Button
+    Friend WithEvents btLöschen As System.Windows.Forms.Button
+    Friend WithEvents btFunktionsauswahl As System.Windows.Forms.Button
+    Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
+    Friend WithEvents btneueZeile As System.Windows.Forms.Button
+    Friend WithEvents btneuerparameter As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
+    Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
+    Friend WithEvents btNeuesSUB As System.Windows.Forms.Button
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents btneuesSUBspeichern As System.Windows.Forms.Button
+    Friend WithEvents tbsubtext As System.Windows.Forms.TextBox
+    Friend WithEvents tbneuesSUB1 As System.Windows.Forms.TextBox
+    Friend WithEvents LNeuesSUB3 As System.Windows.Forms.Label
+    Friend WithEvents LNeuesSUB2 As System.Windows.Forms.Label
+    Friend WithEvents btneuesSUBexit As System.Windows.Forms.Button
+    Friend WithEvents LNeuesSUB1 As System.Windows.Forms.Label
+    Friend WithEvents cbVergleich As System.Windows.Forms.ComboBox
+    Friend WithEvents tbBedingung2 As System.Windows.Forms.TextBox
+    Friend WithEvents tbBedingung1 As System.Windows.Forms.TextBox
+    Friend WithEvents ltruefalse As System.Windows.Forms.Label
+    Friend WithEvents btBedingung2 As System.Windows.Forms.Button
+    Friend WithEvents btBedingung1 As System.Windows.Forms.Button
+    Friend WithEvents cbsubwahl As System.Windows.Forms.ComboBox
+    Friend WithEvents btsubanzeigen As System.Windows.Forms.Button
+    Friend WithEvents ProjektBeendenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btobjektverwaltung As System.Windows.Forms.Button
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents btneuesObjektexit As System.Windows.Forms.Button
+    Friend WithEvents cbObjektart As System.Windows.Forms.ComboBox
+    Friend WithEvents lbObjektart As System.Windows.Forms.Label
+    Friend WithEvents tbobjektname As System.Windows.Forms.TextBox
+    Friend WithEvents lbObjektname As System.Windows.Forms.Label
+    Friend WithEvents btObjektanlegen As System.Windows.Forms.Button
+    Friend WithEvents cbObjektBereich As System.Windows.Forms.ComboBox
+
+End Class
