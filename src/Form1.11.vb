@@ -40,14 +40,14 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' projekt and autostartmerk are only set when autostart.alkm can be opened; if it is missing
+    ''' projekt and autostartmerk are only set when autostart.ALKM can be opened; if it is missing
     ''' the exception is swallowed and both keep their values. The line read is replaced by
     ''' "autostart".
     ''' </summary>
     Private Sub autostart(ByRef projekt As String)
         Try
             Dim pruefstring As Object
-            pruefstring = installationspfad + "\projects\autostart.alkm"
+            pruefstring = installationspfad + "\projects\autostart.ALKM"
             Dim fs As FileStream = New FileStream(pruefstring, FileMode.Open, FileAccess.Read)
             Dim sr As StreamReader = New StreamReader(fs)
             projekt = sr.ReadLine
@@ -68,13 +68,13 @@ Partial Public Class Form1
 
         projektname = projekt
         Dim datei As String
-        datei = installationspfad + "\projects\" + projektname + "*.alk?"
+        datei = installationspfad + "\projects\" + projektname + "*.ALK?"
         Dim dateisuche As Object
         dateisuche = Dir(datei, FileAttribute.Normal)
         Dim nam As Object
         nam = ""
-        ' Each project file gets a working copy with "T" appended, e.g. "demo.alkm" becomes
-        ' "demo.alkmT" and "demo-0.alkp" becomes "demo-0.alkpT"; an existing copy is overwritten.
+        ' Each project file gets a working copy with "T" appended, e.g. "demo.ALKM" becomes
+        ' "demo.ALKMT" and "demo-0.ALKP" becomes "demo-0.ALKPT"; an existing copy is overwritten.
         ' All later reads use these copies.
         While dateisuche <> ""
             nam = dateisuche + "T"
@@ -220,7 +220,7 @@ Partial Public Class Form1
         Dim Datenname As String
 
         OpenFileDialog1.InitialDirectory = installationspfad + "\projects\"           'datei dialog muss aktiviert werden'
-        OpenFileDialog1.Filter = " (*.alkm)|*.alkm"
+        OpenFileDialog1.Filter = " (*.ALKM)|*.ALKM"
         OpenFileDialog1.FileName = ""
         ' Cancelling the dialog changes nothing.
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -256,7 +256,7 @@ Partial Public Class Form1
                 ' continuing the search, and the loop ends once nothing matches.
                 zusatz = installationspfad + "\projects\"
                 tempname = projektname
-                zusatzname = "*.alk?T"
+                zusatzname = "*.ALK?T"
                 ges = zusatz + tempname + zusatzname
                 altdateisuche = Dir(ges, FileAttribute.Normal)
                 While altdateisuche <> ""
@@ -274,7 +274,7 @@ Partial Public Class Form1
 
             ' kopierfunktion alt in t
 
-            datei = installationspfad + "\projects\" + projektname + "*.alk?"
+            datei = installationspfad + "\projects\" + projektname + "*.ALK?"
             Dim dateisuche As Object
             dateisuche = Dir(datei, FileAttribute.Normal)
             Dim nam As Object

@@ -9,7 +9,7 @@ Partial Public Class Form1
         Dim datei, name, endung, element As Object
         Dim keyword As String
         SaveFileDialog1.InitialDirectory = installationspfad + "\projects\"
-        SaveFileDialog1.Filter = "Programm  (*.alkm)|*.alkm"
+        SaveFileDialog1.Filter = "Programm  (*.ALKM)|*.ALKM"
         SaveFileDialog1.FileName = projektname
         If SaveFileDialog1.ShowDialog = DialogResult.OK Then
             datei = ""
@@ -81,7 +81,7 @@ Partial Public Class Form1
             ' to a working copy with "T" appended, e.g. "motor.ALKP" to "motor.ALKPT".
             projektname = datei
 
-            keyword = installationspfad + "\projects\" + projektname + "*.alk?"
+            keyword = installationspfad + "\projects\" + projektname + "*.ALK?"
             name = Dir(keyword)
             element = ""
             Do Until name = ""
@@ -103,10 +103,10 @@ Partial Public Class Form1
         pfadname = namemitpfad
         RVzaehler = 0
         efad = Len(pfadname)
-        ' Drops the first character until no backslash is left, leaving only the file name:
-        ' "C:\p\motor.alkm" becomes "motor.alkm".
+        ' Drops the first character until no backslash or slash is left, leaving only the file
+        ' name: "C:\p\motor.alkm" and "/p/motor.alkm" become "motor.alkm".
         Do
-            RVzaehler = InStr(pfadname, "\")
+            RVzaehler = InStr(pfadname, "\") + InStr(pfadname, "/")
             efad = Len(pfadname)
             If RVzaehler <> 0 Then
                 pfadname = Mid(pfadname, 2, efad - 1)

@@ -129,7 +129,7 @@ Partial Public Class Form1
         ' OBJBIB.txt is read in records of three lines: number, name, type. The record whose name
         ' equals the chosen object's type supplies the library number. If none matches,
         ' objbibnummer stays 0.
-        FileOpen(1, installationspfad + "\BIB\OBJBIB.txt", OpenMode.Input)
+        FileOpen(1, installationspfad + "\bib\OBJBIB.txt", OpenMode.Input)
 
         Dim allerobjnumme
         Dim allerobjname
@@ -160,7 +160,7 @@ Partial Public Class Form1
         ' OBJBIBPART.txt is read in records of three lines: library number, event name, text.
         ' Every record with the found library number adds its event, so one object type can offer
         ' several events.
-        FileOpen(1, installationspfad + "\BIB\OBJBIBPART.txt", OpenMode.Input)
+        FileOpen(1, installationspfad + "\bib\OBJBIBPART.txt", OpenMode.Input)
 
 
         Dim ereignisnummer
@@ -265,8 +265,8 @@ Partial Public Class Form1
             geschrieben.WriteLine(Me.ComboBox1.Items.Item(a))
         Next
 
-        geschrieben.WriteLine(objlistanzelm)
-        For a As Object = 1 To objlistanzelm
+        geschrieben.WriteLine(objzaehler)
+        For a As Object = 1 To objzaehler
 
 
             geschrieben.WriteLine(objname(a))

@@ -172,7 +172,7 @@ Partial Public Class Form1
         ComboBox1.SelectedIndex = cbsubwahl.SelectedIndex + 1
     End Sub
 
-    Private Sub RueckgaengigStornoToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub RueckgaengigStornoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RueckgaengigStornoToolStripMenuItem.Click
         Dim alkattribut, letzteid, titem, nitem, letzteaktion
         Dim elmnummer
         Dim zeile
@@ -197,8 +197,8 @@ Partial Public Class Form1
         alkattribut = Trim(Str(aktuellessub))
         dateinamesichs = dateinamesichs + "-" + Trim(Str(aktuellessub)) + ".ALKS"
 
-        Dim fsichs = New StreamReader(dateinamesichs)
         Try
+            Dim fsichs = New StreamReader(dateinamesichs)
             Dim textzeie As String
             ' The .ALKS file is read in records of five lines. Records of the element in elmstorno
             ' are not copied, and a "STORNO" record among them restores the element named in its
@@ -215,6 +215,19 @@ Partial Public Class Form1
                         stornozielelement = Val(nitem)
                         zielelementtyp = Val(letzteid)
                         elementstorno(stornozielelement) = 0
+                        elementtyp(stornozielelement) = zielelementtyp
+                        ' Deleting removed the element's row when nothing else stood in it, so the
+                        ' row is opened again when another element now takes the element's place.
+                        zielelement = 0
+                        For zeile = 1 To elementanzahl
+                            If zeile <> stornozielelement And elementstorno(zeile) = 0 And elementzeile(zeile) = elementzeile(stornozielelement) And elementspalte(zeile) = elementspalte(stornozielelement) Then zielelement = zeile
+                        Next
+                        If zielelement > 0 Then
+                            For zeile = 1 To elementanzahl
+                                If zeile <> stornozielelement And elementzeile(zeile) >= elementzeile(stornozielelement) Then elementzeile(zeile) = elementzeile(zeile) + 1
+                            Next
+                            endezeile = endezeile + 1
+                        End If
                         Call rueckgaengigprgtab(stornozielelement, zielelementtyp)
                     End If
                 Else
@@ -230,12 +243,12 @@ Partial Public Class Form1
 
                 End If
             Loop While textzeie IsNot Nothing
+            fsichs.Close()
 
         Catch ex As Exception
             Dim ohnecancel = 0
             ohnecancel = MsgBox("No existing cancel!", MsgBoxStyle.Information, "Cancel")
         End Try
-        fsichs.Close()
         FileClose(1)
         ' The boxes and the matrix are rebuilt after the type changes.
         Call boxenloeschen()
@@ -243,6 +256,7 @@ Partial Public Class Form1
         Call boxenordnen()
         Call Boxenzeigen()
         Call matrixaufbau()
+        Call alkpspeichern(aktuellessub)
     End Sub
 
     Private Sub rueckgaengigprgtab(ByVal tmpelmnummer, ByVal tmpelmtyp)

@@ -117,6 +117,31 @@ Partial Public Class Form1
 
     Private Sub btObjektloeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btObjektlöschen.Click
         Dim gegenstandswert As Object = 0
+        ' The object is named by the panel's name and area fields, as insertion takes them; the
+        ' objects after it move up one place.
+        For m As Object = 1 To objzaehler
+            If objname(m) = tbobjektname.Text And objbereich(m) = cbObjektBereich.SelectedItem Then gegenstandswert = m
+        Next
+        If gegenstandswert = 0 Then
+            MsgBox("No valid parameter!", vbCritical, "Check object")
+            Exit Sub
+        End If
+        For m As Object = gegenstandswert To objzaehler - 1
+            objname(m) = objname(m + 1)
+            objtyp(m) = objtyp(m + 1)
+            objbereich(m) = objbereich(m + 1)
+            objid(m) = objid(m + 1)
+        Next
+        objtab(objzaehler, 1) = ""
+        objzaehler = objzaehler - 1
+        For m As Object = 1 To objzaehler
+            objtab(m, 1) = objname(m)
+            objtab(m, 2) = objtyp(m)
+            objtab(m, 3) = objbereich(m)
+        Next
+        ' The filter lists the remaining rows anew.
+        objFilterbutton.PerformClick()
+        alkmspeichern()
     End Sub
 #End Region
 
@@ -132,6 +157,7 @@ Partial Public Class Form1
         '--------------------------------------------------------------------------------------------------------------
         Projektspeichern = 1
         loeschen()
+        Call alkpspeichern(aktuellessub)
     End Sub
 
     Private Sub BTanweinfügen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTanweinfügen.Click
@@ -190,6 +216,7 @@ Partial Public Class Form1
         '--------------------------------------------------------------------------------------------------------------
         Projektspeichern = 1
         subeinfuegen()
+        Call alkpspeichern(aktuellessub)
 
     End Sub
 
@@ -261,8 +288,8 @@ Partial Public Class Form1
                 Dim zukopierendes, zukopierende, objekt As Object
                 zukopierende = Trim(Str(aktuellessub))
                 zukopierendes = Trim(Str(zukopierendeselm))
-                objekt = "*.alk*T"
-                ' For sub 2 and copied element 7 the pattern ends in -2-7*.alk*T. Dir takes the
+                objekt = "*.ALK*T"
+                ' For sub 2 and copied element 7 the pattern ends in -2-7*.ALK*T. Dir takes the
                 ' first matching file, and Windows name matching ignores case.
                 strasseimport = strasseimport & "-" + zukopierende + "-" + zukopierendes + objekt
                 strasseexport = strasseexport & "-" + zukopierende + "-" + Trim(Str(elementanzahl)) + ".ALKAT"
@@ -325,7 +352,7 @@ Partial Public Class Form1
             Fehlerlisteneintrag("No existing definitions!")
         End Try
     End Sub
-    Private Sub bedingungsabfrage()
+    Private Sub bedingungsabfrage() Handles tbBedingung1.TextChanged, tbBedingung2.TextChanged, cbVergleich.SelectedIndexChanged
         '   Binärge Bedingungsverknüpfung: Verglieche je nach Auswahl, zugehöriger Literal 
         '   und den daraus sich ergebenden Wahrheitswert ausgeben.
         Dim vglindex = cbVergleich.SelectedIndex

@@ -19,7 +19,7 @@ Partial Public Class Form1
             eindex = defbox(takt).SelectionStart
             laenge = Len(defbox(takt).Text)
             If eindex >= laenge Then
-                SendKeys.SendWait("{TAB}")
+                SendKeys.Send("{TAB}")
             End If
 
 
@@ -30,7 +30,7 @@ Partial Public Class Form1
             eindex = defbox(takt).SelectionStart
             laenge = Len(defbox(takt).Text)
             If eindex = 0 Then
-                SendKeys.SendWait("+{TAB}")
+                SendKeys.Send("+{TAB}")
             End If
 
 

@@ -16,6 +16,7 @@ Partial Class Form1
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents AblaufWeiter As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AblaufStoppen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RueckgaengigStornoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Panel5 As System.Windows.Forms.Panel
     Friend WithEvents btEinfügen As System.Windows.Forms.Button
     Friend WithEvents btKopieren As System.Windows.Forms.Button
@@ -25,6 +26,7 @@ Partial Class Form1
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents btParameterauswahl As System.Windows.Forms.Button
     Friend WithEvents btLöschen As System.Windows.Forms.Button
+    Friend WithEvents btRueckgaengig As System.Windows.Forms.Button
     Friend WithEvents btFunktionsauswahl As System.Windows.Forms.Button
     Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
     Friend WithEvents btneueZeile As System.Windows.Forms.Button

@@ -65,7 +65,7 @@ Partial Public Class Form1
 
         ' This matches every file starting with the project name whose extension starts with alk
         ' and ends with T.
-        infile = installationspfad + "\projects\" + projektname + "*" + ".alk*T"
+        infile = installationspfad + "\projects\" + projektname + "*" + ".ALK*T"
 
         Datei = Dir(infile)
 

@@ -161,7 +161,7 @@ Partial Public Class Form1
 
     End Sub 'loeschen
 
-    Private Sub btRueckgaengig_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btRueckgaengig_Click(sender As System.Object, e As System.EventArgs) Handles btRueckgaengig.Click
         Dim i, a, j As Object
         Dim z As Object
         If storno > 0 Then
@@ -177,6 +177,10 @@ Partial Public Class Form1
                             If defboxkz(j) = 1 And defboxstorno(j) = 0 And z >= a Then
                                 defbox(j).Text = defbox(j).Text + 1
                             End If
+                            ' The lines below move down again, and so do their references, as
+                            ' DEL moved them up.
+                            If defboxstorno(j) = 0 And defboxzeile(j) >= a Then defboxzeile(j) = defboxzeile(j) + 1
+                            If defboxkz(j) = 3 And defboxstorno(j) = 0 And Mid(defbox(j).Text, 1, 1) = "#" And Val(Mid(defbox(j).Text, 2)) >= a Then defbox(j).Text = "#" & Val(Mid(defbox(j).Text, 2)) + 1
                         Next
                     End If
                     defboxstorno(i) = 0

@@ -216,10 +216,9 @@ Partial Public Class Form1
 
         gefunden = 0
 
-        ' ListBox2 must hold at least anzbibpos+1 items, because the loop reads up to index
-        ' anzbibpos. The list index becomes the function number that is used as the key in
-        ' FKTBIBPOS column 1.
-        For knr = 0 To anzbibpos
+        ' ListBox2 holds the Close entry and the anzfkt functions. The list index becomes the
+        ' function number that is used as the key in FKTBIBPOS column 1.
+        For knr = 0 To anzfkt
             vergleich = ListBox2.Items(knr)
             If vergleich = pruefstring Then
                 gefunden = 1

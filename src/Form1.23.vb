@@ -47,9 +47,9 @@ Partial Public Class Form1
                     sumzeilen = sumzeilen + 1
                 End If
             Next
-            ' The count is written only when the row has parameters, so a row without parameters
-            ' is just its number and formula.
-            If sumzeilen <> 0 Then dateihandle.WriteLine(sumzeilen)
+            ' The count is written for every row, 0 for a row without parameters, as alkaladen and
+            ' anweisungenabarbeiten read it.
+            dateihandle.WriteLine(sumzeilen)
             For j = 1 To anzbox
                 If defboxkz(j) = 3 And defboxstorno(j) = 0 And defbox(j).Text <> "" And defboxzeile(j) = i Then
                     ' Each parameter takes two lines: its heading label, then its value.

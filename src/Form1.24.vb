@@ -13,7 +13,8 @@ Partial Public Class Form1
 
     Private Sub AblaufWeiter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AblaufWeiter.Click
         ' Keeps its value between clicks. While it is zero or more, a click only selects that
-        ' ComboBox1 entry and returns without stepping.
+        ' ComboBox1 entry and returns without stepping: first the part, then START, after which
+        ' the run steps on.
         Static sb As Object = -1
         ' Keeps its value between clicks. 3 follows the normal successor column; 4 follows the
         ' other one, chosen when a condition leaves schalterrl at 0.
@@ -25,7 +26,7 @@ Partial Public Class Form1
         Dim zw1 As Object
         If sb >= 0 Then
             ComboBox1.SelectedIndex = sb
-            sb = 0
+            sb = IIf(sb > 0, 0, -1)
             Exit Sub
         End If
         ' After a comment symbol (type 10) this click restores its normal image and ends the run.
@@ -221,6 +222,7 @@ Partial Public Class Form1
                     helfstr2 = helfstr2 & ("-" + z1 + "-" + zw1 + "." + "ALKBT")
 
                     If File.Exists(helfstr2) Then
+                        schalterrl = 0
                         Call bedingungladen(helfstr2)
                         Call bedingungenabarbeiten()
                         If schalterrl = 0 Then

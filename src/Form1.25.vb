@@ -6,7 +6,7 @@ Partial Public Class Form1
 
     Private Sub objektevereinbaren()
         Dim dateimitnamen
-        dateimitnamen = installationspfad + "\projects\" + projektname + ".alkmt"
+        dateimitnamen = installationspfad + "\projects\" + projektname + ".ALKMT"
 
         Dim laufzahl, stellezaehler
         Dim zeile
@@ -69,6 +69,7 @@ Partial Public Class Form1
                     runbutnam(runbutzaehl) = objektname
                     runbutton(runbutzaehl) = New Button
                     runbutton(runbutzaehl).Tag = objektname
+                    AddHandler runbutton(runbutzaehl).MouseClick, AddressOf runbuttonklick
                 End If
             Next
         Loop While Not EOF(1)
@@ -79,7 +80,7 @@ Partial Public Class Form1
     Private Sub ereignissevereinbaren()
 
         Dim dateimitnamen
-        dateimitnamen = installationspfad + "\projects\" + projektname + ".alkmt"
+        dateimitnamen = installationspfad + "\projects\" + projektname + ".ALKMT"
 
         Dim knot, eventtyp
         Dim stellezaehler, pos
@@ -89,12 +90,15 @@ Partial Public Class Form1
         subzaehler = Val(LineInput(1))
 
         If subzaehler > 0 Then
-            ' Each line is expected as knot.eventtyp and is split at the first dot.
+            ' An event part is named knot.eventtyp and is split at the first dot; a part added by
+            ' name has no dot and is not split.
             For stellezaehler = 1 To subzaehler Step 1
                 zeile = LineInput(1) 'variablen auslesen
                 pos = InStr(zeile, ".")
-                knot = Mid(zeile, 1, pos - 1)
-                eventtyp = Mid(zeile, pos + 1, Len(zeile) - pos)
+                If pos > 0 Then
+                    knot = Mid(zeile, 1, pos - 1)
+                    eventtyp = Mid(zeile, pos + 1, Len(zeile) - pos)
+                End If
             Next
         End If
 

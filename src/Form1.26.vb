@@ -85,7 +85,7 @@ Partial Public Class Form1
                     Exit Sub
                 End If
                 Select Case p
-                    Case "Fenster"
+                    Case "Surface"
                         Select Case w
                             Case "Backcolor"
                                 x = runfenster.BackColor
@@ -98,7 +98,7 @@ Partial Public Class Form1
                             Case "Positionx"
                             Case "Positiony"
                         End Select
-                    Case "Eingabe"
+                    Case "Textbox"
                         Dim i2 As Integer = 0
                         ' The last element with a matching name wins; i2 stays 0 if none matches.
                         For g = 1 To runboxzaehl
@@ -112,7 +112,7 @@ Partial Public Class Form1
                             Case "Positionx"
                             Case "Positiony"
                         End Select
-                    Case "Beschriftung"
+                    Case "Label"
                         Dim i2 As Integer = 0
                         For g = 1 To runlabzaehl
                             If runlabnam(g) = v Then i2 = g
@@ -125,7 +125,7 @@ Partial Public Class Form1
                             Case "Positionx"
                             Case "Positiony"
                         End Select
-                    Case "Schaltflaeche"
+                    Case "Button"
                         Dim i2 As Integer = 0
                         For g = 1 To runbutzaehl
                             If runbutnam(g) = v Then i2 = g

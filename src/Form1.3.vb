@@ -149,45 +149,45 @@ Partial Public Class Form1
         For i = 1 To 200 Step 1
             symbol(i) = New PictureBox
         Next i
-        symbol(1).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\anweisung.png")
-        symbol(2).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\frage.png")
-        symbol(3).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\Schleifenkopf.png")
-        symbol(4).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\Schleifenfuss.png")
+        symbol(1).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/anweisung.png")
+        symbol(2).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/frage.png")
+        symbol(3).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/Schleifenkopf.png")
+        symbol(4).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/Schleifenfuss.png")
 
-        symbol(9).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\Start.png")
-        symbol(10).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\Stop.png")
-
-
-        symbol(15).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\ol.png")
-        symbol(16).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\or.png")
-        symbol(11).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\weiterv.png")
-        symbol(13).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\weiterh.png")
-        symbol(17).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\ul.png")
-        symbol(18).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\ur.png")
-        symbol(12).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\mitte.png")
-        symbol(28).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\Part.png")
-        symbol(29).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\Partstart.png")
-        symbol(30).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\Partende.png")
-
-        symbol(101).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertanweisung.png")
-        symbol(102).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertfrage.png")
-        symbol(103).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertschleifenkopf.png")
-        symbol(104).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertschleifenfuss.png")
-
-        symbol(109).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertstart.png")
-        symbol(110).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertstop.png")
+        symbol(9).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/Start.png")
+        symbol(10).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/Stop.png")
 
 
-        symbol(115).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertol.png")
-        symbol(116).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertor.png")
-        symbol(111).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertweiterv.png")
-        symbol(113).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertweiterh.png")
-        symbol(117).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertul.png")
-        symbol(118).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertur.png")
-        symbol(112).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertmitte.png")
-        symbol(128).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertpart.png")
-        symbol(129).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertpartstart.png")
-        symbol(130).Image = System.Drawing.Image.FromFile(installationspfad + "\symbols\invertpartende.png")
+        symbol(15).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/ol.png")
+        symbol(16).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/or.png")
+        symbol(11).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/weiterv.png")
+        symbol(13).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/weiterh.png")
+        symbol(17).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/ul.png")
+        symbol(18).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/ur.png")
+        symbol(12).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/mitte.png")
+        symbol(28).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/Part.png")
+        symbol(29).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/Partstart.png")
+        symbol(30).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/Partende.png")
+
+        symbol(101).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertanweisung.png")
+        symbol(102).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertfrage.png")
+        symbol(103).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertschleifenkopf.png")
+        symbol(104).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertschleifenfuss.png")
+
+        symbol(109).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertstart.png")
+        symbol(110).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertstop.png")
+
+
+        symbol(115).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertol.png")
+        symbol(116).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertor.png")
+        symbol(111).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertweiterv.png")
+        symbol(113).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertweiterh.png")
+        symbol(117).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertul.png")
+        symbol(118).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertur.png")
+        symbol(112).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertmitte.png")
+        symbol(128).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertpart.png")
+        symbol(129).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertpartstart.png")
+        symbol(130).Image = System.Drawing.Image.FromFile(installationspfad + "/symbols/invertpartende.png")
 
 
         cbVergleich.Items.Add(" >      Hat das obere Feld einen groesseren Wert?")

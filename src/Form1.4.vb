@@ -3,10 +3,6 @@ Partial Public Class Form1
 
 
 
-    Private Declare Function GetAsyncKeyState Lib "user32" _
-    (ByVal vKey As Integer) As Integer
-
-
     ''' <summary>
     ''' The box is created hidden at index elementanzahl; boxenordnen positions it and makes it
     ''' visible. elementanzahl must already be the new element's number.
@@ -121,14 +117,14 @@ Partial Public Class Form1
 
         ' The image is read from disk on every enter. A missing file makes Image.FromFile throw
         ' FileNotFoundException.
-        Dim bild As Image = Image.FromFile(installationspfad + "\symbols\rubber2.bmp", True)
+        Dim bild As Image = Image.FromFile(installationspfad + "/symbols/rubber2.bmp", True)
         PictureBox1.Image = bild
     End Sub
 
 
     Private Sub PictureBox1_MouseLeave1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.MouseLeave
 
-        Dim bild As Image = Image.FromFile(installationspfad + "\symbols\rubber.bmp", True)
+        Dim bild As Image = Image.FromFile(installationspfad + "/symbols/rubber.bmp", True)
         PictureBox1.Image = bild
     End Sub
 

@@ -41,6 +41,7 @@ Partial Class Form1
         Me.btzeilenergebnis = New System.Windows.Forms.Button()
         Me.btneueZeile = New System.Windows.Forms.Button()
         Me.btLöschen = New System.Windows.Forms.Button()
+        Me.btRueckgaengig = New System.Windows.Forms.Button()
         Me.btParameterauswahl = New System.Windows.Forms.Button()
         Me.Panel3 = New System.Windows.Forms.Panel()
         Me.listlaufzeitfehler = New System.Windows.Forms.ListBox()
@@ -56,6 +57,7 @@ Partial Class Form1
         Me.ProjektBeendenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AblaufWeiter = New System.Windows.Forms.ToolStripMenuItem()
         Me.AblaufStoppen = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RueckgaengigStornoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.ColorDialog1 = New System.Windows.Forms.ColorDialog()
@@ -287,6 +289,7 @@ Partial Class Form1
         Me.Panel5.Controls.Add(Me.btzeilenergebnis)
         Me.Panel5.Controls.Add(Me.btneueZeile)
         Me.Panel5.Controls.Add(Me.btLöschen)
+        Me.Panel5.Controls.Add(Me.btRueckgaengig)
         Me.Panel5.Controls.Add(Me.btParameterauswahl)
         Me.Panel5.Location = New System.Drawing.Point(0, 34)
         Me.Panel5.Name = "Panel5"
@@ -471,6 +474,14 @@ Partial Class Form1
         Me.btLöschen.Text = "DEL"
         Me.btLöschen.UseVisualStyleBackColor = True
         '
+        'btRueckgaengig
+        '
+        Me.btRueckgaengig.Location = New System.Drawing.Point(1278, 9)
+        Me.btRueckgaengig.Name = "btRueckgaengig"
+        Me.btRueckgaengig.Size = New System.Drawing.Size(52, 25)
+        Me.btRueckgaengig.Text = "UNDO"
+        Me.btRueckgaengig.UseVisualStyleBackColor = True
+        '
         'btParameterauswahl
         '
         Me.btParameterauswahl.Font = New System.Drawing.Font("Comic Sans MS", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -548,7 +559,7 @@ Partial Class Form1
         'MenuStrip2
         '
         Me.MenuStrip2.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.MenuStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DateiMenue, Me.AblaufWeiter, Me.AblaufStoppen})
+        Me.MenuStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DateiMenue, Me.AblaufWeiter, Me.AblaufStoppen, Me.RueckgaengigStornoToolStripMenuItem})
         Me.MenuStrip2.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip2.Name = "MenuStrip2"
         Me.MenuStrip2.Size = New System.Drawing.Size(1676, 31)
@@ -594,6 +605,12 @@ Partial Class Form1
         Me.AblaufStoppen.Name = "AblaufStoppen"
         Me.AblaufStoppen.Size = New System.Drawing.Size(57, 27)
         Me.AblaufStoppen.Text = "Stop"
+        '
+        'RueckgaengigStornoToolStripMenuItem
+        '
+        Me.RueckgaengigStornoToolStripMenuItem.Font = New System.Drawing.Font("Comic Sans MS", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RueckgaengigStornoToolStripMenuItem.Name = "RueckgaengigStornoToolStripMenuItem"
+        Me.RueckgaengigStornoToolStripMenuItem.Text = "Undo"
         '
         'OpenFileDialog1
         '
