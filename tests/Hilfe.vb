@@ -16,6 +16,7 @@ Public Module Hilfe
     ''' <summary>The files each file dialog listed.</summary>
     Public ReadOnly Gelistet As New List(Of String)
     Public ReadOnly Projekte As String = Path.Combine(Application.StartupPath, "projects")
+    Private ReadOnly Beantwortet As New HashSet(Of Form)
 
     ''' <summary>Starts the program on an empty projects folder.</summary>
     Function Starten() As Form1
@@ -39,7 +40,8 @@ Public Module Hilfe
     End Function
 
     Private Sub Antworten_Tick(sender As Object, e As EventArgs)
-        For Each fenster In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal).ToList()
+        For Each fenster In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso Beantwortet.Add(o)).ToList()
+
             Dim text = fenster.GetType().GetField("msgbox_text", Alle)?.GetValue(fenster)
             Gesagt.Add(If(Antworten.Count = 0, "!", "") & If(text, fenster.Text))
             Dim antwort = If(Antworten.Count = 0, "Cancel", Antworten.Dequeue())
@@ -50,7 +52,9 @@ Public Module Hilfe
                 Alles(fenster).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = teile(0)
             End If
             Dim knopf = Alles(fenster).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = teile.Last())
-            If knopf Is Nothing Then fenster.Close() Else knopf.PerformClick()
+            ' The click is posted, so a window it opens in turn is answered by the next tick.
+            If knopf Is Nothing Then fenster.Close() Else fenster.BeginInvoke(New Action(AddressOf knopf.PerformClick))
+
         Next
     End Sub
 
