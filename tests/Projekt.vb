@@ -6,8 +6,9 @@ Public Class Projekt
         Objekt(f, "Zahl", "Variable")
         Anweisung(f, 2, {"SETCONTENT", "VAR=Zahl", "NUM=5"})
         Druecken(Element(f, 2))
-        Menue(f, "DateiSpeichernMenue", "Demo|Save")
+        Menue(f, "DateiSpeichernMenue", Path.Combine(Projekte, "Demo") & "|Save")
         Assert.Equal("Demo", Feld(f, "projektname"))
+
         Menue(f, "ProjektBeendenToolStripMenuItem", "No")
         Assert.Equal({"Save As", "Save?"}, Gesagt)
         Assert.Equal({"Demo-0-3.ALKA", "Demo-0.ALKP", "Demo.ALKM"}, Directory.GetFiles(Projekte).Select(Function(d) Path.GetFileName(d)).OrderBy(Function(d) d, StringComparer.Ordinal))
