@@ -85,7 +85,21 @@ Public Class Definitionen
     End Sub
 
     <Fact>
+    Sub Zeile_KopierenUndEinfuegen()
+        Dim f = Starten()
+        Anweisung(f, 2, {"ADD", "Value=1", "Value=2"}, {"SUBTRACT", "Value=#1", "Value=1"})
+        Anklicken(Boxen(f)(1))
+        Klick(f, "btKopieren")
+        Anklicken(Boxen(f)(8))
+        Klick(f, "btEinfügen")
+        Assert.Equal({"=1", "f(x)=ADD", "Value=1", "Value=2", "=", "=2", "f(x)=ADD", "Value=1", "Value=2", "=",
+                      "=3", "f(x)=SUBTRACT", "Value=#1", "Value=1", "="}, Definition(f).Take(15))
+        Beenden(f)
+    End Sub
+
+    <Fact>
     Sub Pfeiltasten_WechselnDieBox()
+
         Dim f = Starten()
         Anweisung(f, 2, {"ADD", "Value=12"})
         Anklicken(Boxen(f)(3))
