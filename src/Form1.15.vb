@@ -228,6 +228,9 @@ Partial Public Class Form1
                             Next
                             endezeile = endezeile + 1
                         End If
+                        ' The chart grows again to hold the element where deleting shrank it.
+                        If elementzeile(stornozielelement) > endezeile Then endezeile = elementzeile(stornozielelement)
+                        If elementspalte(stornozielelement) > endespalte Then endespalte = elementspalte(stornozielelement)
                         Call rueckgaengigprgtab(stornozielelement, zielelementtyp)
                     End If
                 Else
@@ -264,8 +267,8 @@ Partial Public Class Form1
         Dim zielelement = Val(tmpelmnummer)
         Dim sichelement
 
-        ' Only the first matching row is changed; a type code other than 1, 2, 3, 12 or 28 leaves
-        ' column 2 as it is.
+        ' Only the first matching row is changed; a type code other than 1, 2, 3, 4, 12 or 28
+        ' leaves column 2 as it is.
         For zeile = 1 To prgzeilenanzahl Step 1
             sichelement = prgtabelle(zeile, 1)
             sichelement = Val(sichelement)
@@ -273,6 +276,8 @@ Partial Public Class Form1
                 If tmpelmtyp = 1 Then prgtabelle(zeile, 2) = "ANWEISUNG"
                 If tmpelmtyp = 2 Then prgtabelle(zeile, 2) = "FRAGE-START"
                 If tmpelmtyp = 3 Then prgtabelle(zeile, 2) = "SCHLEIFE"
+                If tmpelmtyp = 4 Then prgtabelle(zeile, 2) = "SCHLEIFE?"
+
                 If tmpelmtyp = 12 Then prgtabelle(zeile, 2) = "FRAGE-ENDE"
                 If tmpelmtyp = 28 Then prgtabelle(zeile, 2) = "SUB"
                 Exit For

@@ -177,7 +177,29 @@ Public Class Ablaufplan
     End Sub
 
     <Fact>
+    Sub Rueckgaengig_NachFrageUndSchleife_BleibtDerPlanBedienbar()
+        Dim f = Starten()
+        Einfuegen(f, 2, "btFrageeinfügen")
+        Einfuegen(f, 3, "btelmlöschen", "Yes")
+        Menue(f, "RueckgaengigStornoToolStripMenuItem")
+        Assert.Equal({0L, 9L, 10L, 2L, 12L, 16L, 18L, 15L, 17L}, Typen(f))
+        Assert.Equal({1, 3, 5, 6, 4, 2}, Schritte(f, 6))
+        Menue(f, "AblaufStoppen")
+        Einfuegen(f, 2, "btSchleifenkopfeinfügen")
+        Einfuegen(f, 2, "btSchleifenfusseinfügen")
+        Einfuegen(f, 9, "btelmlöschen", "Yes")
+        Menue(f, "RueckgaengigStornoToolStripMenuItem")
+        Assert.Contains("10 SCHLEIFE? 2 9", Tabelle(f))
+        Einfuegen(f, 9, "btelmlöschen", "Yes")
+        Assert.Equal(3, Gesagt.Count)
+        Assert.NotEqual(0L, CType(Feld(f, "elementstorno"), Long())(9))
+
+        Beenden(f)
+    End Sub
+
+    <Fact>
     Sub Rueckgaengig_OhneLoeschung_MeldetEsUndLaesstDateinummerFrei()
+
         Dim f = Starten()
         Menue(f, "RueckgaengigStornoToolStripMenuItem", "OK")
         Assert.Equal({"No existing cancel!"}, Gesagt)
