@@ -356,35 +356,43 @@ Partial Public Class Form1
         '   Binärge Bedingungsverknüpfung: Verglieche je nach Auswahl, zugehöriger Literal 
         '   und den daraus sich ergebenden Wahrheitswert ausgeben.
         Dim vglindex = cbVergleich.SelectedIndex
-        ' A SelectedIndex of -1 or above 4 matches no case and leaves ltruefalse unchanged.
+        ' Two numbers are compared as numbers, as the run does; other texts as strings.
+        Dim wert1 As Object = tbBedingung1.Text, wert2 As Object = Me.tbBedingung2.Text
+        If IsNumeric(wert1) And IsNumeric(wert2) Then wert1 = Val(wert1) : wert2 = Val(wert2)
+        ' A SelectedIndex of -1 matches no case and leaves ltruefalse unchanged.
         Select Case vglindex
             Case 0              '   >
-                ' The texts are compared as strings, not as numbers, so "10" > "9" is false.
-                If tbBedingung1.Text > Me.tbBedingung2.Text Then
+                If wert1 > wert2 Then
                     ltruefalse.Text = "WAHR! Bedingung erfuellt."
                 Else
                     ltruefalse.Text = "FALSCH! Bedingung nicht erfuellt."
                 End If
             Case 1              '   >=
-                If tbBedingung1.Text >= Me.tbBedingung2.Text Then
+                If wert1 >= wert2 Then
                     ltruefalse.Text = "WAHR! Bedingung erfuellt."
                 Else
                     ltruefalse.Text = "FALSCH! Bedingung nicht erfuellt."
                 End If
             Case 2              '   <
-                If tbBedingung1.Text < Me.tbBedingung2.Text Then
+                If wert1 < wert2 Then
                     ltruefalse.Text = "WAHR! Bedingung erfuellt."
                 Else
                     ltruefalse.Text = "FALSCH! Bedingung nicht erfuellt."
                 End If
             Case 3              '   <=
-                If tbBedingung1.Text <= Me.tbBedingung2.Text Then
+                If wert1 <= wert2 Then
                     ltruefalse.Text = "WAHR! Bedingung erfuellt."
                 Else
                     ltruefalse.Text = "FALSCH! Bedingung nicht erfuellt."
                 End If
             Case 4              '   =
-                If tbBedingung1.Text = Me.tbBedingung2.Text Then
+                If wert1 = wert2 Then
+                    ltruefalse.Text = "WAHR! Bedingung erfuellt."
+                Else
+                    ltruefalse.Text = "FALSCH! Bedingung nicht erfuellt."
+                End If
+            Case 5              '   <>
+                If wert1 <> wert2 Then
                     ltruefalse.Text = "WAHR! Bedingung erfuellt."
                 Else
                     ltruefalse.Text = "FALSCH! Bedingung nicht erfuellt."

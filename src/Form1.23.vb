@@ -31,15 +31,17 @@ Partial Public Class Form1
         dateihandle.WriteLine(sumzeilen)
         '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         For i = 1 To sumzeilen
+            ' Every row is written as a whole record: the row number, then the text of its first
+            ' matching formula box, an empty line for a row without one.
+            dateihandle.WriteLine(i)
+            Dim fkttext = ""
             For j = 1 To anzbox
-                ' Only the first matching formula box of a row is written: the row number, then
-                ' its text.
                 If defboxkz(j) = 2 And defboxstorno(j) = 0 And defbox(j).Text <> "" And defboxzeile(j) = i Then
-                    dateihandle.WriteLine(i)
-                    dateihandle.WriteLine(defbox(j).Text)
+                    fkttext = defbox(j).Text
                     Exit For
                 End If
             Next
+            dateihandle.WriteLine(fkttext)
             ' From here on, sumzeilen holds the number of parameters in row i.
             sumzeilen = 0
             For j = 1 To anzbox

@@ -203,13 +203,15 @@ Partial Public Class Form1
         Dim _ergebnis = 0
         valinhalt = 0
         subvarGefunden = 0
+        Dim _praefix = "global."
+        If aktuellessub > 0 Then _praefix = ComboBox1.Items(aktuellessub) + "."
         For subvarPosi = 1 To Val(runparamzahl)
             valinhalt = runparamwert(subvarPosi)
             subvarGefunden = 0
             For z = 1 To runvarzaehl
-                ' Unlike runSUBTRAHIERE, no sub or "global." prefix is added, so a parameter must
-                ' carry the full stored name.
-                If runvarnam(z) = runparamwert(subvarPosi) Then
+                ' As in runSUBTRAHIERE, the name is found with the sub or "global." prefix, or as
+                ' written in full.
+                If runvarnam(z) = runparamwert(subvarPosi) Or runvarnam(z) = _praefix + runparamwert(subvarPosi) Then
                     ' From here valinhalt holds the variable's index, not the parameter text.
                     valinhalt = z
                     subvarGefunden = 1

@@ -116,12 +116,15 @@ Public Class Definitionen
     <Fact>
     Sub ZeileOhneParameter_KommtRichtigZurueckUndLaeuft()
         Dim f = Starten()
-        Anweisung(f, 2, {"SHOWSURF"}, {"ADD", "Value=2", "Value=3"})
+        Anweisung(f, 2, {"SHOWSURF"}, {"ADD", "Value=2", "Value=3"}, {"SUBTRACT", "Value=#2", "Value=1"})
+        Anklicken(Boxen(f).First(Function(b) b?.Text = "ADD"))
+        Klick(f, "btneueZeile")
         Druecken(Element(f, 2))
         Druecken(Element(f, 3))
-        Assert.Equal({"=1", "f(x)=SHOWSURF", "=2", "f(x)=ADD", "Value=2", "Value=3"}, Definition(f).Take(6))
+        Assert.Equal({"=1", "f(x)=SHOWSURF", "=2", "f(x)=", "=3", "f(x)=ADD", "Value=2", "Value=3",
+                      "=4", "f(x)=SUBTRACT", "Value=#3", "Value=1"}, Definition(f).Take(12))
         Assert.Equal({1, 3}, Schritte(f, 2))
-        Assert.Equal(5.0, CType(Feld(f, "zeilenergebnisse"), Object())(2))
+        Assert.Equal({5, 4}, CType(Feld(f, "zeilenergebnisse"), Object()).Skip(3).Take(2).Select(Function(e) CInt(e)))
         Beenden(f)
     End Sub
 
@@ -130,16 +133,18 @@ Public Class Definitionen
         Dim f = Starten()
         Einfuegen(f, 2, "btFrageeinfügen")
         Druecken(Element(f, 3))
-        Bedingung(f, "7", 0, "5")
+        Bedingung(f, "12", 0, "7")
         Assert.Equal("WAHR! Bedingung erfuellt.", CType(Feld(f, "ltruefalse"), Label).Text)
         Auswahl(f, "cbVergleich").SelectedIndex = 2
         Assert.Equal("FALSCH! Bedingung nicht erfuellt.", CType(Feld(f, "ltruefalse"), Label).Text)
+        Auswahl(f, "cbVergleich").SelectedIndex = 5
+        Assert.Equal("WAHR! Bedingung erfuellt.", CType(Feld(f, "ltruefalse"), Label).Text)
         Druecken(Element(f, 2))
-        Assert.Equal({"7", "2", "5"}, File.ReadAllLines(Datei(f, "-0-3.ALKBT")))
+        Assert.Equal({"12", "5", "7"}, File.ReadAllLines(Datei(f, "-0-3.ALKBT")))
         Bedingung(f, "", 1, "")
         Druecken(Element(f, 3))
-        Assert.Equal({"7", "5"}, {Kasten(f, "tbBedingung1").Text, Kasten(f, "tbBedingung2").Text})
-        Assert.Equal(2, Auswahl(f, "cbVergleich").SelectedIndex)
+        Assert.Equal({"12", "7"}, {Kasten(f, "tbBedingung1").Text, Kasten(f, "tbBedingung2").Text})
+        Assert.Equal(5, Auswahl(f, "cbVergleich").SelectedIndex)
         Beenden(f)
     End Sub
 End Class

@@ -53,7 +53,7 @@ Public Class Lauf
         Dim f = Starten()
         Objekt(f, "Zahl", "Variable")
         Einfuegen(f, 2, "btSchleifenkopfeinfügen")
-        Anweisung(f, 2, {"ADD", "Value=global.Zahl", "Value=1"}, {"SETCONTENT", "VAR=Zahl", "REF=#1"})
+        Anweisung(f, 2, {"ADD", "Value=Zahl", "Value=1"}, {"SETCONTENT", "VAR=Zahl", "REF=#1"})
         Einfuegen(f, 2, "btSchleifenfusseinfügen")
         Druecken(Element(f, 5))
         Bedingung(f, "Zahl", 1, "3")
