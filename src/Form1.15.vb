@@ -277,7 +277,6 @@ Partial Public Class Form1
                 If tmpelmtyp = 2 Then prgtabelle(zeile, 2) = "FRAGE-START"
                 If tmpelmtyp = 3 Then prgtabelle(zeile, 2) = "SCHLEIFE"
                 If tmpelmtyp = 4 Then prgtabelle(zeile, 2) = "SCHLEIFE?"
-
                 If tmpelmtyp = 12 Then prgtabelle(zeile, 2) = "FRAGE-ENDE"
                 If tmpelmtyp = 28 Then prgtabelle(zeile, 2) = "SUB"
                 Exit For
