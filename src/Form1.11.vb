@@ -175,7 +175,7 @@ Partial Public Class Form1
 
                 ' Each record is four lines: index, row, column, type. Records are stored by their
                 ' own index, and reading stops at the record whose index equals elementanzahl, so
-                ' that record must come last.
+                ' that record must come last; a file cut short before it gives the default chart.
                 Dim elemzaehlvar As Object
                 Do
                     elemzaehlvar = Val(Datename1.ReadLine())
@@ -185,6 +185,7 @@ Partial Public Class Form1
                     ' Loaded elements always start unmarked; elmstorno is only written into
                     ' elementstorno when a row or column is deleted.
                     elementstorno(elemzaehlvar) = 0
+                    If Datename1.EndOfStream Then Datename1.Close() : Throw New EndOfStreamException()
 
                 Loop Until elemzaehlvar = elementanzahl
 
@@ -209,6 +210,11 @@ Partial Public Class Form1
                 Datename1.Close()
 
             End If
+        Catch ex As EndOfStreamException
+            ' The boxes of the default chart are built again by the caller.
+            ReDim Preserve boxen(elementanzahl)
+            Call initialisieren()
+            Call boxenloeschen()
         Catch ex As Exception
         End Try
     End Sub
@@ -379,6 +385,7 @@ Partial Public Class Form1
                         elementspalte(elemzaehlvar) = Val(Datename1.ReadLine())
                         elementtyp(elemzaehlvar) = Val(Datename1.ReadLine())
                         elementstorno(elemzaehlvar) = 0
+                        If Datename1.EndOfStream Then Datename1.Close() : Throw New EndOfStreamException()
 
                     Loop Until elemzaehlvar = elementanzahl
 
@@ -401,6 +408,11 @@ Partial Public Class Form1
                     Datename1.Close()
 
                 End If
+            Catch ex As EndOfStreamException
+                ' A chart file cut short gives the default chart, whose boxes are built below.
+                ReDim Preserve boxen(elementanzahl)
+                Call initialisieren()
+                Call boxenloeschen()
             Catch ex As Exception
             End Try
 

@@ -212,13 +212,13 @@ Partial Public Class Form1
         Dim i, verschiebung, typ As Object, j, l As Object
         ' Only one loop head may be open at a time; any nonzero value refuses the insert.
         If Schleifenkopfoffen = 0 Then
-            Schleifenkopfoffen = Schleifenkopfoffen + 1
             If elementtyp(auswahlelement) = 9 Or _
                 elementtyp(auswahlelement) = 15 Or _
                 elementtyp(auswahlelement) = 16 Or _
                 elementtyp(auswahlelement) = 13 Then
                 i = MsgBox("Insert not allowed!", , "Insert functionblock")
             Else
+                Schleifenkopfoffen = Schleifenkopfoffen + 1
                 ' Each accepted insert takes the next loop number, which prgtabaendern receives
                 ' for a type 11 element.
                 schleifenzaehler = schleifenzaehler + 1

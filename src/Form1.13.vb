@@ -25,7 +25,7 @@ Partial Public Class Form1
         prgzeilenanzahl = prgzeilenanzahl + 1
         ReDim prgtabelle(prgzeilenanzahl, 5)
         elmcode = Val(auswahlelement)
-        For zeile = 1 To prgzeilenanzahl
+        For zeile = 1 To endzeile1
             code = objectholder(zeile, 1)
             code = Val(code)
             If elmcode = code Then
@@ -60,6 +60,7 @@ Partial Public Class Form1
                 Exit For
             End If
         Next zeile
+        If prgtabelle(1, 1) Is Nothing Then prgtabelle = objectholder : prgzeilenanzahl = endzeile1
         prgtabpruefen()
     End Sub
 
@@ -172,7 +173,7 @@ Partial Public Class Form1
         prgzeilenanzahl = prgzeilenanzahl + 1
         ReDim prgtabelle(prgzeilenanzahl, 5)
         elmcode = Val(auswahlelement)
-        For zeile = 1 To prgzeilenanzahl
+        For zeile = 1 To endzeile1
             code = objectholder(zeile, 1)
             code = Val(code)
             If elmcode = code Then
@@ -204,6 +205,7 @@ Partial Public Class Form1
                 Exit For
             End If
         Next zeile
+        If prgtabelle(1, 1) Is Nothing Then prgtabelle = objectholder : prgzeilenanzahl = endzeile1
         prgtabpruefen()
     End Sub
 

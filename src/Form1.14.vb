@@ -25,10 +25,10 @@ Partial Public Class Form1
         Dim vergleichsnummer As Object
         Dim element1 As Object
         ' The SUB row is placed before the first row whose column 1 matches the selected element
-        ' number. Only that first match is used.
+        ' number. Only that first match is used; without one the table is left as it was.
         vergleichsnummer = Val(auswahlelement)
 
-        For a As Object = 1 To prgzeilenanzahl
+        For a As Object = 1 To neuezeilenanzahl
             vergleich1 = neuetabelle(a, 1)
             vergleich1 = Val(vergleich1)
 
@@ -72,6 +72,7 @@ Partial Public Class Form1
             End If
 
         Next
+        If prgtabelle(1, 1) Is Nothing Then prgtabelle = neuetabelle : prgzeilenanzahl = neuezeilenanzahl
         prgtabpruefen()
     End Sub
 

@@ -39,7 +39,7 @@ Partial Public Class Form1
         '-------Deklaration und Initialisierung----------------------------------------
         Dim dateinamealk As String
         textablauf = ""
-        Dim zeilenanzahl = 0
+        Dim zeilenanzahl As Object = 0
         spaltenkz = 0
         maxspalte = 0
 

@@ -36,6 +36,7 @@ Partial Public Class Form1
             ' before it is recomputed below, or the old ones stay on the panel.
             For k = 1 To objlistanzcount                                                              ' remove old textbox
                 Panel7.Controls.Remove(objlistanz(k))
+                objlistanz(k).Dispose()
             Next
 
             ' The arrays are 1-based, so index 0 is never used.

@@ -29,6 +29,7 @@ Partial Public Class Form1
             ' Cells from the previous run are removed first; objlistanzcount still holds their
             ' number.
             Panel7.Controls.Remove(objlistanz(zdurchl))
+            objlistanz(zdurchl).Dispose()
         Next
         Dim gefiltertezeilen As New ListBox
         Dim objfilt, objdaten As Object
@@ -111,7 +112,7 @@ Partial Public Class Form1
                 Panel7.Refresh()
             Next
             A = A + 1
-        Loop Until objliste >= objlistanzelm * objlistspaltanz
+        Loop Until objliste > objlistanzelm * objlistspaltanz
 
     End Sub
 
@@ -288,9 +289,9 @@ Partial Public Class Form1
                 Dim zukopierendes, zukopierende, objekt As Object
                 zukopierende = Trim(Str(aktuellessub))
                 zukopierendes = Trim(Str(zukopierendeselm))
-                objekt = "*.ALK*T"
-                ' For sub 2 and copied element 7 the pattern ends in -2-7*.ALK*T. Dir takes the
-                ' first matching file, and Windows name matching ignores case.
+                objekt = ".ALKAT"
+                ' For sub 2 and copied element 7 the name ends in -2-7.ALKAT, the element's own
+                ' definition file, and Windows name matching ignores case.
                 strasseimport = strasseimport & "-" + zukopierende + "-" + zukopierendes + objekt
                 strasseexport = strasseexport & "-" + zukopierende + "-" + Trim(Str(elementanzahl)) + ".ALKAT"
                 Dim odir, dateiname As Object

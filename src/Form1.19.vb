@@ -43,13 +43,15 @@ Partial Public Class Form1
             eindex = defbox(takt).SelectionStart
             Dim teilstring As Object
             teilstring = Mid(defbox(takt).Text, 1, eindex)
+            laenge = TextRenderer.MeasureText(teilstring, defbox(takt).Font).Width
             Dim qbpos As Object
             qbpos = defbox(takt).Location.X + laenge
 
-            Dim vorher(99)
-            Dim nacher(99)
+            Dim vorher(anzbox)
+            Dim nacher(anzbox)
             ' Only boxes in the target row get edge positions; the closest left or right edge to
-            ' qbpos decides which box receives focus.
+            ' the caret's position qbpos decides which box receives focus. Without a target row
+            ' the focus stays.
             For i = 1 To anzbox
                 If defboxzeile(i) = qbzeile Then
                     vorher(i) = defbox(i).Location.X
@@ -60,11 +62,12 @@ Partial Public Class Form1
 
             Dim diff As Object = 0
             Dim mindiff = 99999
-            Dim mini
+            Dim mini = takt
 
             ' The strict less-than keeps the lowest index on equal distances. mindiff starts at
-            ' 99999, so the first real distance always replaces it.
-            For i = 1 To 99
+            ' 99999, so the first distance in the target row always replaces it.
+            For i = 1 To anzbox
+                If defboxzeile(i) <> qbzeile Then Continue For
                 diff = Math.Abs(qbpos - vorher(i))
                 If diff < mindiff Then
                     mindiff = diff
@@ -92,11 +95,12 @@ Partial Public Class Form1
             eindex = defbox(takt).SelectionStart
             Dim teilstring As Object
             teilstring = Mid(defbox(takt).Text, 1, eindex)
+            laenge = TextRenderer.MeasureText(teilstring, defbox(takt).Font).Width
             Dim qbpos As Object
             qbpos = defbox(takt).Location.X + laenge
 
-            Dim vorher(99)
-            Dim nacher(99)
+            Dim vorher(anzbox)
+            Dim nacher(anzbox)
             For i = 1 To anzbox
                 If defboxzeile(i) = qbzeile Then
                     vorher(i) = defbox(i).Location.X
@@ -107,9 +111,10 @@ Partial Public Class Form1
 
             Dim diff As Object = 0
             Dim mindiff = 99999
-            Dim mini
+            Dim mini = takt
 
-            For i = 1 To 99
+            For i = 1 To anzbox
+                If defboxzeile(i) <> qbzeile Then Continue For
                 diff = Math.Abs(qbpos - vorher(i))
                 If diff < mindiff Then
                     mindiff = diff
@@ -190,6 +195,7 @@ Partial Public Class Form1
             defaktuellebox = zeilenreferenzbox
             zeilenreferenzbox = 0
             labelfehlermeldung.Text = ""
+            Exit Sub
         End If
 
 
@@ -224,6 +230,8 @@ Partial Public Class Form1
         Dim quellobjekt As TextBox
         Dim quelltag As Object
         quellobjekt = sender
+        ' A box already taken off the panel, when another element was chosen, is not checked.
+        If quellobjekt.Parent Is Nothing Then Exit Sub
         quelltag = Val(quellobjekt.Tag)
         Dim breiteboxtext = 0
         Dim breiteboxueberschrift = 0

@@ -259,8 +259,9 @@ Partial Public Class Form1
 
         Dim nummer, i, suchergebnis, funktionsnummer, zeilennummer, kopi, suchstring, parametername, funktionskennung, treffer, zeileroh, passendezeile, kleinezeile, fortschrittszeile, prüfzeile, zeilenuebereinstimmung, zeilenunterschied, j, alleszeilen, ergebnis, a, zeilennummer1, pos
 
-        ' Choosing Close (index 0) leaves the caption as it was. The lookup below still runs with
-        ' that caption.
+        ' Choosing Close (index 0) leaves the caption as it was and only closes the list. Clearing
+        ' the list (index -1) changes nothing.
+        If listboxparameter.SelectedIndex = -1 Then Exit Sub
         If listboxparameter.SelectedIndex <> 0 Then
             boxueberschrift(defaktuellebox).Text = listboxparameter.SelectedItem
         End If
@@ -269,6 +270,7 @@ Partial Public Class Form1
 
         listboxparameter.Visible = False
         defbox(treffer).Focus()
+        If listboxparameter.SelectedIndex = 0 Then Exit Sub
 
         If aktuellefunktion = "" Or aktuellefunktionsnummer = 0 Then
             MsgBox("Function missing!")
@@ -339,7 +341,7 @@ Partial Public Class Form1
         maxbox = 0
         Call zeilennummerfeststellen(maxbox)
 
-        If hilfsstring >= maxbox Then
+        If Val(hilfsstring) >= Val(maxbox) Then
             Fehlerlisteneintrag("You can only reference a line above!")
             Exit Sub
         End If
@@ -391,7 +393,7 @@ Partial Public Class Form1
 
         Select Case parametertyp
             Case "FARBE"
-                ColorDialog1.ShowDialog()
+                If ColorDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
                 FarbeA = ColorDialog1.Color()
                 defbox(defaktuellebox).Text = FarbeA.ToString
             Case "POINT"
@@ -407,14 +409,14 @@ Partial Public Class Form1
                 ListBoxparametertyp.Items.Add("FIXED 3D")
                 ListBoxparametertyp.Visible = True
             Case "SCHRIFT"
-                FontDialog1.ShowDialog()
+                If FontDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
                 FontName = FontDialog1.Font()
                 defbox(defaktuellebox).Text = FontName.ToString
             Case "ICON"
                 OpenFileDialog1.FileName = ""
                 OpenFileDialog1.Title = "ueberschrift"
                 OpenFileDialog1.Filter = "*ico|*.ico"
-                OpenFileDialog1.ShowDialog()
+                If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
                 TypeName = OpenFileDialog1.FileName
                 defbox(defaktuellebox).Text = TypeName
             Case "GROESSE"

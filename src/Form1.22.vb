@@ -145,6 +145,8 @@ Partial Public Class Form1
 
 
             Next
+            ' The copied line moves down with the others, so a further paste copies it again.
+            If kopierzeile >= defaktuellezeile Then kopierzeile = kopierzeile + 1
             'Zeilnzeiger in Zeilnzeigern hochzählen
             Dim ystelle, aktuellerwert, neuerwert, laength
             ystelle = ""

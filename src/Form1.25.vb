@@ -246,9 +246,8 @@ Partial Public Class Form1
             End If
         Next
 
-        ' The object name is read from the second parameter pair, so it has to be stored in that
-        ' position.
-        name = runparamwert(2)
+        ' Without an Objekt parameter the object name is read from the second parameter pair.
+        If name = "" Then name = runparamwert(2)
 
         If name <> "" Then
 

@@ -60,7 +60,7 @@ Partial Public Class Form1
                 End If
                 ' l becomes the 1-based position of the element's type in cbObjektart; the third
                 ' entry (g = 2) gives l = 3, matching column 1 of OBJBIBVAR.
-                For g = 0 To cbObjektart.Items.Count
+                For g = 0 To cbObjektart.Items.Count - 1
                     If p = cbObjektart.Items(g) Then
                         l = g + 1
                         Exit For
@@ -93,7 +93,7 @@ Partial Public Class Form1
                                 x = runfenster.Width
                             Case "Heigth"
                                 x = runfenster.Height
-                            Case "Headline"
+                            Case "Text"
                                 x = runfenster.Text
                             Case "Positionx"
                             Case "Positiony"
@@ -206,7 +206,7 @@ Partial Public Class Form1
                 End If
                 ' k is found the same way as l above: the 1-based position of the target element's
                 ' type in cbObjektart.
-                For g = 0 To cbObjektart.Items.Count
+                For g = 0 To cbObjektart.Items.Count - 1
                     If o = cbObjektart.Items(g) Then
                         k = g + 1
                         Exit For

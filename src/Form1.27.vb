@@ -33,12 +33,12 @@ Partial Public Class Form1
             ' A missing or unreadable file is only listed; evaluation goes on with empty operands.
             Call Fehlerlisteneintrag("Parameter missing!")
         End Try
-        Dim bedvariableinhalt = 0
-        Dim bwert2 = 0
-        ' Only values Val reads as above zero count as numbers. Anything else is looked up as a
-        ' variable of the current sub, or of "global" when aktuellessub is 0. An unknown name
+        Dim bedvariableinhalt As Double = 0
+        Dim bwert2 As Double = 0
+        ' Only values Val reads as other than zero count as numbers. Anything else is looked up as
+        ' a variable of the current sub, or of "global" when aktuellessub is 0. An unknown name
         ' stays 0.
-        If Val(bedvariable) > 0 Then 'Prüfen ob die Variable eine Zahl ist
+        If Val(bedvariable) <> 0 Then 'Prüfen ob die Variable eine Zahl ist
             bedvariableinhalt = Val(bedvariable)
         Else
             Dim _variablenname As Object
@@ -56,7 +56,7 @@ Partial Public Class Form1
             Next zaehl
         End If
         ' Same rule as for the left operand.
-        If Val(bedwert2) > 0 Then
+        If Val(bedwert2) <> 0 Then
             bwert2 = Val(bedwert2)
         Else
             Dim _variablenname As Object
@@ -74,8 +74,9 @@ Partial Public Class Form1
             Next zaehl
         End If
 
-        Dim bedingungstyp = bedvergleich
-        ' Codes 0 to 5 mean >, >=, <, <=, =, <>. Any other code leaves the flag untouched.
+        Dim bedingungstyp = Val(bedvergleich)
+        ' Codes 0 to 5 mean >, >=, <, <=, =, <>, and Val reads a missing code as 0. Any other code
+        ' leaves the flag untouched.
         Select Case bedingungstyp
             Case 0
                 If bedvariableinhalt > bwert2 Then
@@ -159,7 +160,7 @@ Partial Public Class Form1
 
             End If
         Next valis
-        Dim _ergebnis = 0
+        Dim _ergebnis As Double = 0
         ' The first parameter seeds the result; only later ones are subtracted.
         If subvarParamVorhanden(1) = 1 Then
             _ergebnis = Val(runvar(subvarParamPos(1)))
@@ -200,7 +201,7 @@ Partial Public Class Form1
         Dim valinhalt As Object
         Dim subvarParamPos As Object
         Dim subvarGefunden As Object
-        Dim _ergebnis = 0
+        Dim _ergebnis As Double = 0
         valinhalt = 0
         subvarGefunden = 0
         Dim _praefix = "global."

@@ -118,6 +118,7 @@ Partial Public Class Form1
         ' The image is read from disk on every enter. A missing file makes Image.FromFile throw
         ' FileNotFoundException.
         Dim bild As Image = Image.FromFile(installationspfad + "/symbols/rubber2.bmp", True)
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = bild
     End Sub
 
@@ -125,6 +126,7 @@ Partial Public Class Form1
     Private Sub PictureBox1_MouseLeave1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.MouseLeave
 
         Dim bild As Image = Image.FromFile(installationspfad + "/symbols/rubber.bmp", True)
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = bild
     End Sub
 
@@ -168,7 +170,7 @@ Partial Public Class Form1
         Panel2.Height = Panel1.Height + ComboBox1.Height
 
         pkt.X = Location.X + 10
-        pkt.Y = PictureBox1.Location.Y + PictureBox1.Width
+        pkt.Y = PictureBox1.Location.Y + PictureBox1.Height
         Panel3.Location = pkt
 
         Panel3.Width = Panel1.Width

@@ -173,9 +173,10 @@ Partial Public Class Form1
         datei = datei & "-" + ret + "." + "ALKPT"
 
         ' Any read or index failure falls back to the default two-element chart.
+        Dim readFile As StreamReader = Nothing
         Try
             'Konnekt aufbauen 
-            Dim readFile As StreamReader = New StreamReader(datei)
+            readFile = New StreamReader(datei)
             Dim Line As Object
 
             'Kopf
@@ -214,8 +215,10 @@ Partial Public Class Form1
                 elementtyp(control) = Val(readFile.ReadLine)
                 elementstorno(control) = 0
                 ' The loop ends only on the record whose number equals elementanzahl, so that
-                ' record must come last in the file; records may come in any order before it.
+                ' record must come last in the file; records may come in any order before it. A
+                ' file that ends before it goes to the default chart.
                 If (control = elementanzahl) Then Exit Do
+                If readFile.EndOfStream Then Throw New EndOfStreamException()
 
             Loop
 
@@ -242,6 +245,10 @@ Partial Public Class Form1
             Call Boxenzeigen()
 
         Catch ae As Exception
+            If readFile IsNot Nothing Then readFile.Close()
+            ' elementanzahl may already come from the file, and initialisieren removes that many
+            ' boxes.
+            ReDim Preserve boxen(elementanzahl)
             Call initialisieren()
         End Try
 

@@ -310,7 +310,7 @@ Partial Public Class Form1
             Call prgtabloeschen(p)
             ersatzhoch = p
         Else
-            Call elementfuellen(r, q, 2)
+            Call elementfuellen(r + 1, q, 12)
             ersatzhoch = elementanzahl
         End If
 

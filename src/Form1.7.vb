@@ -171,7 +171,8 @@ Partial Public Class Form1
 
         t2 = Val(auswahlelement)
 
-        For z = 1 To prgzeilenanzahl
+        ' Without a matching row the table is left as it was.
+        For z = 1 To ak
 
             t1 = tt(z, 1)
             t1 = Val(t1)
@@ -216,6 +217,7 @@ Partial Public Class Form1
                 '----------------------------------------------------
             End If
         Next
+        If prgtabelle(1, 1) Is Nothing Then prgtabelle = tt : prgzeilenanzahl = ak
         prgtabpruefen()
     End Sub
     '--------------------------------------------------------------------------------------------------------'

@@ -233,7 +233,8 @@ Partial Public Class Form1
 
         'Prüfung, wo das auszuwählende Element in der Tabelle steht
 
-        For elementzeiger = 1 To prgzeilenanzahl
+        ' Without a matching row the table is left as it was.
+        For elementzeiger = 1 To vorgänger_prgtab
 
             tabellenzeichen = zwischentabelle(elementzeiger, 1)
 
@@ -305,6 +306,7 @@ Partial Public Class Form1
                 Exit For
             End If
         Next elementzeiger
+        If prgtabelle(1, 1) Is Nothing Then prgtabelle = zwischentabelle : prgzeilenanzahl = vorgänger_prgtab
 
         prgtabpruefen()
 

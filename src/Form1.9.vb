@@ -65,8 +65,9 @@ Partial Public Class Form1
                     prgtabelle(izaehl2 - 1, 5) = prgtabelle(izaehl2, 5)
                 Next
                 ' The found row now holds the former next line, so the previous row's column 3 is
-                ' pointed at that line's number, closing the chain around the removed one.
-                prgtabelle(izaehl - 1, 3) = prgtabelle(izaehl, 1)
+                ' pointed at that line's number, closing the chain around the removed one; after
+                ' the last row it is 0.
+                prgtabelle(izaehl - 1, 3) = IIf(izaehl < prgzeilenanzahl, prgtabelle(izaehl, 1), 0)
                 Exit For
             End If
         Next

@@ -31,6 +31,11 @@ Public Class Ablaufplan
         Druecken(Element(f, 3))
         Assert.Equal("SHOWSURF", Boxen(f)(2).Text)
         Beenden(f)
+        Kuerzen(Path.Combine(Projekte, "autostart-0.ALKP"))
+        f = Zeigen()
+        Assert.Equal("autostart", Feld(f, "projektname"))
+        Assert.Equal({0L, 9L, 10L}, Typen(f))
+        Beenden(f)
     End Sub
 
     <Fact>
@@ -116,9 +121,10 @@ Public Class Ablaufplan
     <Fact>
     Sub Schleife_KopfUndFuss_ZweiterKopfAbgewiesen()
         Dim f = Starten()
+        Einfuegen(f, 1, "btSchleifenkopfeinfügen", "OK")
         Einfuegen(f, 2, "btSchleifenkopfeinfügen")
         Einfuegen(f, 2, "btSchleifenkopfeinfügen", "OK")
-        Assert.Equal({"There is already a head! Please insert first a base!"}, Gesagt)
+        Assert.Equal({"Insert not allowed!", "There is already a head! Please insert first a base!"}, Gesagt)
         Einfuegen(f, 2, "btSchleifenfusseinfügen")
         Assert.Equal({0L, 9L, 10L, 3L, 4L}, Typen(f))
         Assert.Equal({"1 START 3 0", "3 SCHLEIFE 4 0", "4 SCHLEIFE? 2 3", "2 STOP 0 0"}, Tabelle(f))
@@ -242,6 +248,9 @@ Public Class Ablaufplan
         Auswahl(f, "ComboBox1").SelectedIndex = 1
         Assert.Equal({0L, 9L, 10L, 1L}, Typen(f))
         Auswahl(f, "ComboBox1").SelectedIndex = 0
+        Assert.Equal({0L, 9L, 10L}, Typen(f))
+        Kuerzen(Datei(f, "-1.ALKPT"))
+        Auswahl(f, "ComboBox1").SelectedIndex = 1
         Assert.Equal({0L, 9L, 10L}, Typen(f))
         Beenden(f)
     End Sub

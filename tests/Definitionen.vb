@@ -35,6 +35,11 @@ Public Class Definitionen
         Waehlen(Liste(f, "ListBoxparametertyp"), "TRUE")
         Assert.Equal("TRUE", Boxen(f)(4).Text)
         Assert.Equal("TXT", Ueberschriften(f)(4).Text)
+        Anklicken(Boxen(f)(4))
+        Klick(f, "btParameterauswahl")
+        Waehlen(Liste(f, "listboxparameter"), "Close           X")
+        Assert.Equal("TXT", Ueberschriften(f)(4).Text)
+        Assert.False(Liste(f, "ListBoxparametertyp").Visible)
         Beenden(f)
     End Sub
 
@@ -94,6 +99,13 @@ Public Class Definitionen
         Klick(f, "btEinfügen")
         Assert.Equal({"=1", "f(x)=ADD", "Value=1", "Value=2", "=", "=2", "f(x)=ADD", "Value=1", "Value=2", "=",
                       "=3", "f(x)=SUBTRACT", "Value=#1", "Value=1", "="}, Definition(f).Take(15))
+        Anklicken(Boxen(f)(6))
+        Klick(f, "btKopieren")
+        Anklicken(Boxen(f)(1))
+        Klick(f, "btEinfügen")
+        Anklicken(Boxen(f)(1))
+        Klick(f, "btEinfügen")
+        Assert.Equal({"f(x)=SUBTRACT", "f(x)=SUBTRACT", "f(x)=ADD", "f(x)=ADD", "f(x)=SUBTRACT"}, Definition(f).Where(Function(d) d.StartsWith("f(x)")).Take(5))
         Beenden(f)
     End Sub
 
@@ -114,17 +126,39 @@ Public Class Definitionen
     End Sub
 
     <Fact>
+    Sub VieleZeilen_VerweisNachObenUndPfeiltasten()
+        Dim f = Starten()
+        Anweisung(f, 2, {"ADD", "Value=1"})
+        For i = 1 To 16
+            Anklicken(Boxen(f)(2))
+            Klick(f, "btneueZeile")
+        Next
+        Dim zeile = CType(Feld(f, "defboxzeile"), Object())
+        Dim kz = CType(Feld(f, "defboxkz"), Object())
+        Dim b = Enumerable.Range(1, CInt(Feld(f, "anzbox"))).First(Function(i) CInt(zeile(i)) = 15 AndAlso CInt(kz(i)) = 3)
+        Anklicken(Boxen(f)(b))
+        Boxen(f)(b).Text = "#9"
+        Anklicken(Boxen(f)(2))
+        Assert.DoesNotContain("You can only reference a line above!", Fehlerliste(f))
+        Anklicken(Boxen(f)(b))
+        Rufen(f, "boxkey", Boxen(f)(b), New PreviewKeyDownEventArgs(Keys.Down))
+        Application.DoEvents()
+        Assert.Equal(16, CInt(Feld(f, "defaktuellezeile")))
+        Beenden(f)
+    End Sub
+
+    <Fact>
     Sub ZeileOhneParameter_KommtRichtigZurueckUndLaeuft()
         Dim f = Starten()
-        Anweisung(f, 2, {"SHOWSURF"}, {"ADD", "Value=2", "Value=3"}, {"SUBTRACT", "Value=#2", "Value=1"})
+        Anweisung(f, 2, {"SHOWSURF"}, {"ADD", "Value=2.5", "Value=3"}, {"SUBTRACT", "Value=#2", "Value=1.25"})
         Anklicken(Boxen(f).First(Function(b) b?.Text = "ADD"))
         Klick(f, "btneueZeile")
         Druecken(Element(f, 2))
         Druecken(Element(f, 3))
-        Assert.Equal({"=1", "f(x)=SHOWSURF", "=2", "f(x)=", "=3", "f(x)=ADD", "Value=2", "Value=3",
-                      "=4", "f(x)=SUBTRACT", "Value=#3", "Value=1"}, Definition(f).Take(12))
+        Assert.Equal({"=1", "f(x)=SHOWSURF", "=2", "f(x)=", "=3", "f(x)=ADD", "Value=2.5", "Value=3",
+                      "=4", "f(x)=SUBTRACT", "Value=#3", "Value=1.25"}, Definition(f).Take(12))
         Assert.Equal({1, 3}, Schritte(f, 2))
-        Assert.Equal({5, 4}, CType(Feld(f, "zeilenergebnisse"), Object()).Skip(3).Take(2).Select(Function(e) CInt(e)))
+        Assert.Equal({5.5, 4.25}, CType(Feld(f, "zeilenergebnisse"), Object()).Skip(3).Take(2).Select(Function(e) CDbl(e)))
         Beenden(f)
     End Sub
 

@@ -284,6 +284,11 @@ Public Module Hilfe
         Return Application.OpenForms.OfType(Of runfenster).FirstOrDefault()
     End Function
 
+    ''' <summary>Cuts a chart file short after its head and first element record.</summary>
+    Sub Kuerzen(datei As String)
+        File.WriteAllLines(datei, File.ReadAllLines(datei).Take(11))
+    End Sub
+
     ''' <summary>Leaves the program, answering No to "Save?".</summary>
     Sub Beenden(f As Form1)
         Antworten.Enqueue("No")

@@ -33,11 +33,11 @@ Public Class Lauf
     Sub Frage_VerzweigtNachVariable_JedeNachIhrerEigenenBedingung()
         Dim f = Starten()
         Objekt(f, "Zahl", "Variable")
-        Anweisung(f, 2, {"SETCONTENT", "VAR=Zahl", "NUM=5"})
+        Anweisung(f, 2, {"SETCONTENT", "VAR=Zahl", "NUM=2.4"})
         Einfuegen(f, 2, "btFrageeinfügen")
         Einfuegen(f, 2, "btFrageeinfügen")
         Druecken(Element(f, 4))
-        Bedingung(f, "Zahl", 0, "2")
+        Bedingung(f, "Zahl", 0, "2.1")
         Druecken(Element(f, 10))
         Bedingung(f, "Zahl", 0, "7")
         Druecken(Element(f, 2))
@@ -100,7 +100,7 @@ Public Class Lauf
         Auswahl(f, "cbEreigniswahl").SelectedItem = "Klick"
         Klick(f, "btneuesSUBspeichern")
         Auswahl(f, "ComboBox1").SelectedIndex = 0
-        Anweisung(f, 2, {"SHOWSURF", "Name=Fenster1"}, {"SHOWOBJ", "Name=k", "Objekt=Knopf"})
+        Anweisung(f, 2, {"SHOWSURF", "Name=Fenster1"}, {"SHOWOBJ", "Objekt=Knopf", "Name=k"})
         Druecken(Element(f, 2))
         Assert.Equal({1, 3, 2, 2}, Schritte(f, 4))
         Dim knopf = Laufenster().Controls.OfType(Of Button).Single()
@@ -114,12 +114,15 @@ Public Class Lauf
     <Fact>
     Sub Zuweisung_LiestObjekteigenschaftUnterIhremTyp()
         Dim f = Starten()
+        Objekt(f, "Fenster1", "Surface")
         Objekt(f, "Box1", "Textbox")
         Objekt(f, "Lab1", "Label")
-        Anweisung(f, 2, {"SETCONTENT", "OBJVAR=Box1.Text", "TXT=hello"}, {"SETCONTENT", "OBJVAR=Lab1.Text", "OBJVAR=Box1.Text"})
+        Anweisung(f, 2, {"SETCONTENT", "OBJVAR=Box1.Text", "TXT=hello"}, {"SETCONTENT", "OBJVAR=Lab1.Text", "OBJVAR=Box1.Text"},
+                  {"SETCONTENT", "OBJVAR=Fenster1.Text", "TXT=Hallo"}, {"SETCONTENT", "OBJVAR=Box1.Text", "OBJVAR=Fenster1.Text"})
         Druecken(Element(f, 2))
         Schritte(f, 2)
         Assert.Equal("hello", CType(Feld(f, "runlabel"), Label())(1).Text)
+        Assert.Equal("Hallo", CType(Feld(f, "runbox"), TextBox())(1).Text)
         Beenden(f)
     End Sub
 End Class

@@ -30,5 +30,11 @@ Public Class Projekt
 
 
         Assert.False(File.Exists(Path.Combine(Projekte, "Demo.ALKMT")))
+        f = Zeigen()
+        Kuerzen(Path.Combine(Projekte, "Demo-0.ALKP"))
+        Menue(f, "DateiLadenMenue", "Demo.ALKM|Open")
+        Assert.Equal("Demo", Feld(f, "projektname"))
+        Assert.Equal({0L, 9L, 10L}, Typen(f))
+        Beenden(f)
     End Sub
 End Class
