@@ -212,7 +212,6 @@ Partial Public Class Form1
             End If
         Catch ex As EndOfStreamException
             ' The boxes of the default chart are built again by the caller.
-            ReDim Preserve boxen(elementanzahl)
             Call initialisieren()
             Call boxenloeschen()
         Catch ex As Exception
@@ -410,7 +409,6 @@ Partial Public Class Form1
                 End If
             Catch ex As EndOfStreamException
                 ' A chart file cut short gives the default chart, whose boxes are built below.
-                ReDim Preserve boxen(elementanzahl)
                 Call initialisieren()
                 Call boxenloeschen()
             Catch ex As Exception

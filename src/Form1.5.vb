@@ -59,6 +59,9 @@ Partial Public Class Form1
         'Initialisiert
         Dim cnt
         Markierte_Elemente.Items.Clear()
+        ' elementanzahl may come from a chart file that failed to load, so the box array is sized
+        ' to it before boxenloeschen walks it.
+        ReDim Preserve boxen(elementanzahl)
         Call boxenloeschen()
         anweisungszaehler = 0
         fragenzaehler = 0
@@ -246,9 +249,6 @@ Partial Public Class Form1
 
         Catch ae As Exception
             If readFile IsNot Nothing Then readFile.Close()
-            ' elementanzahl may already come from the file, and initialisieren removes that many
-            ' boxes.
-            ReDim Preserve boxen(elementanzahl)
             Call initialisieren()
         End Try
 
