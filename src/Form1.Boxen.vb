@@ -262,8 +262,8 @@ Partial Public Class Form1
             boxinvertieren()
         Else
             ' The high bit &H8000 of GetAsyncKeyState means the key is down right now. With either
-            ' Shift key down the click adds to the selection instead of replacing it.
-            If (GetAsyncKeyState(shiftl) And &H8000) = &H8000 Or (GetAsyncKeyState(shiftr) And &H8000) = &H8000 Then
+            ' Ctrl key down the click adds to the selection instead of replacing it.
+            If (GetAsyncKeyState(strglinks) And &H8000) = &H8000 Or (GetAsyncKeyState(strgrechts) And &H8000) = &H8000 Then
 
                 boxinvertieren()
 

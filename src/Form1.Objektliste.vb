@@ -121,10 +121,9 @@ Partial Public Class Form1
     Private Sub objspaltknopfdrueck(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim c As Object
         Dim spaltknopf As Button
-        Dim dummylist As New ListBox
+        Dim sortierliste As New ListBox
 
-        Dim ordnung
-        Dim canfang
+        Dim zeichen
         Dim r
         Dim a
         Dim b
@@ -132,58 +131,57 @@ Partial Public Class Form1
         Dim neuertext
         Dim i
         Dim k
-        Dim textdummy() As String
-        Dim sv
+        Dim textkopie() As String
+        Dim spaltenzaehler
         Dim art
 
         spaltknopf = sender
         a = spaltknopf.Tag
-        dummylist.Items.Clear()
+        sortierliste.Items.Clear()
         objtabordnung.Items.Clear()
 
-        sv = 0
+        spaltenzaehler = 0
         ' Each column-a entry gets its row number after "#". Str adds a leading space, e.g. "abc#
         ' 2".
         c = 1
         For i = 1 To objlistanzcount
-            sv = sv + 1
-            If sv = a Then
-                dummylist.Items.Add(objlistanz(i).Text & "#" & Str(c))
+            spaltenzaehler = spaltenzaehler + 1
+            If spaltenzaehler = a Then
+                sortierliste.Items.Add(objlistanz(i).Text & "#" & Str(c))
             End If
-            If sv = objlistspaltanz Then
-                sv = 0
+            If spaltenzaehler = objlistspaltanz Then
+                spaltenzaehler = 0
                 c = c + 1
             End If
         Next
 
         ' Equal texts then order by the row-number text, so " 10" comes before " 2".
-        dummylist.Sorted = True
+        sortierliste.Sorted = True
         Refresh()
         neuertext = ""
         b = 0
-        ordnung = ""
-        canfang = 0
-        For i = 0 To dummylist.Items.Count - 1
+        zeichen = ""
+        For i = 0 To sortierliste.Items.Count - 1
             neuertext = ""
-            b = Len(dummylist.Items.Item(i))
+            b = Len(sortierliste.Items.Item(i))
             ' This reads backwards to the last "#" and skips the space, so "x#y# 12" still yields
             ' 12.
             Do
-                ordnung = Mid(dummylist.Items.Item(i), b, 1)
-                If ordnung <> " " And ordnung <> "#" Then
-                    neuertext = ordnung + neuertext
+                zeichen = Mid(sortierliste.Items.Item(i), b, 1)
+                If zeichen <> " " And zeichen <> "#" Then
+                    neuertext = zeichen + neuertext
                 Else
                 End If
                 b = b - 1
 
-            Loop Until ordnung = "#"
+            Loop Until zeichen = "#"
             objtabordnung.Items.Add(Val(neuertext))
         Next
 
         ' The texts are copied first because the boxes are overwritten in place below.
-        ReDim textdummy(objlistanzcount)
+        ReDim textkopie(objlistanzcount)
         For k = 1 To objlistanzcount
-            textdummy(k) = objlistanz(k).Text
+            textkopie(k) = objlistanz(k).Text
         Next
 
         r = 0
@@ -197,7 +195,7 @@ Partial Public Class Form1
                 ' Row r is taken as the three cells ending at r*objlistspaltanz. With 3 columns,
                 ' row 2 gives boxes 4, 5 and 6.
                 art = Val(r * objlistspaltanz - 3 + c)
-                neuertext = textdummy(art)
+                neuertext = textkopie(art)
                 objlistanz(z).Text = neuertext
                 z = z + 1
             Next

@@ -2,15 +2,7 @@ Imports System.Drawing.Drawing2D
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Dim d
-
     Private Sub objektoberflaecheanlegen()
-        d += 1
-        If d = 2 Then
-            Dim test
-            test = 1
-        End If
-
         objlistanzelm = 100
         objlistspaltanz = 3
         ' Only the first objlistspaltanz values are used; each header button gets that value minus
@@ -197,7 +189,7 @@ Partial Public Class Form1
         neuerpunkt = objspaltknopf(1).Location
         neuerpunkt.Y = neuerpunkt.Y + 10
         Dim obji As Object = 1
-        Dim listspa As Object = 1
+        Dim listzeile As Object = 1
         Do
             neuerpunkt.Y = objlistanz(1).Height + neuerpunkt.Y
 
@@ -207,10 +199,10 @@ Partial Public Class Form1
                 neuerpunkt.X = objspaltknopf(i).Location.X - 1
                 objlistanz(obji).Location = neuerpunkt
                 objlistanz(obji).Width = objspaltknopf(i).Width + 4
-                objlistanz(obji).Text = objtab(listspa, i)
+                objlistanz(obji).Text = objtab(listzeile, i)
                 obji += 1
             Next
-            listspa += 1
+            listzeile += 1
         Loop Until obji >= objlistanzelm * objlistspaltanz
 
     End Sub

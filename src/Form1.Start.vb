@@ -4,19 +4,16 @@ Partial Public Class Form1
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
-        Dim veraname As String
-        veraname = Application.StartupPath
-
         Panel7.Visible = False
         Dim i As Object
         Dim j, k As Object
-        Dim e2 As Object
-        Dim z1, zx, zy As Object
-        e2 = installationspfad + "\bib\OBJBIB.txt" 'öffne Objekt
+        Dim objbibdatei As Object
+        Dim z1, objbibpartdatei, objbibvardatei As Object
+        objbibdatei = installationspfad + "\bib\OBJBIB.txt" 'öffne Objekt
 
         ' File number 1 is reused for every library, so each FileClose must run before the next
         ' FileOpen(1, ...).
-        FileOpen(1, e2, OpenMode.Input, OpenAccess.Default)
+        FileOpen(1, objbibdatei, OpenMode.Input, OpenAccess.Default)
         z1 = "" : i = 0
 
         ' Each record in OBJBIB.txt is three lines: a key line that is discarded, the object name,
@@ -33,9 +30,9 @@ Partial Public Class Form1
 
         FileClose(1)
 
-        zx = installationspfad + "\bib\OBJBIBPART.txt" 'öffne Objekt
+        objbibpartdatei = installationspfad + "\bib\OBJBIBPART.txt" 'öffne Objekt
         i = 0
-        FileOpen(1, zx, OpenMode.Input, OpenAccess.Default)
+        FileOpen(1, objbibpartdatei, OpenMode.Input, OpenAccess.Default)
         z1 = ""
 
 
@@ -53,9 +50,9 @@ Partial Public Class Form1
         FileClose(1)
 
 
-        zy = installationspfad + "\bib\OBJBIBVAR.txt" 'öffne Objekt
+        objbibvardatei = installationspfad + "\bib\OBJBIBVAR.txt" 'öffne Objekt
         i = 0
-        FileOpen(1, zy, OpenMode.Input, OpenAccess.Default)
+        FileOpen(1, objbibvardatei, OpenMode.Input, OpenAccess.Default)
         z1 = ""
 
         Do
@@ -79,13 +76,6 @@ Partial Public Class Form1
 
 
         Dim toolTip1 As New ToolTip()
-        Dim toolTip2 As New ToolTip()
-        Dim toolTip3 As New ToolTip()
-        Dim toolTip4 As New ToolTip()
-        Dim toolTip5 As New ToolTip()
-        Dim toolTip6 As New ToolTip()
-        Dim toolTip7 As New ToolTip()
-        Dim toolTip8 As New ToolTip()
 
         ' Set up the ToolTip text for the Object.
         toolTip1.SetToolTip(btelmlöschen, "Del Functionblock")

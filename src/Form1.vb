@@ -47,8 +47,7 @@ Partial Public Class Form1
     ''' value, so arithmetic and comparisons on them are late-bound.
     ''' </summary>
     Dim Projektspeichern = 0
-    Dim sAppPath As String = Application.StartupPath
-    Dim installationspfad = sAppPath
+    Dim installationspfad = Application.StartupPath
     Dim projektname = "ALGOLOK-"
     Dim elementanzahl = 0
     Dim elementzeile() As Long
@@ -110,8 +109,8 @@ Partial Public Class Form1
     ''' message queue and keyboard focus. A set high bit in the result means the key is down.
     ''' </summary>
     Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Integer
-    Dim shiftl = 162
-    Dim shiftr = 163
+    Dim strglinks = Keys.LControlKey
+    Dim strgrechts = Keys.RControlKey
 
     'Deklaration definieren
     Dim defbox() As TextBox
