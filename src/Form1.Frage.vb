@@ -3,18 +3,14 @@ Partial Public Class Form1
 
     Private Sub frageeinfuegen()
 
-        Dim ersatzhoch
-        Dim ersatzrunter
-        Dim ersatzlinks
-        Dim ersatzrechts
-        Dim ersatzbuffet
-        Dim ersatzbuffetoben
-        Dim ersatzbuffetunten
-        Dim ersatzbuffetlinks
-        Dim ersatzbuffetrechts
-        Dim schritt
-        Dim i, j, q, r
-        Dim n, o, p
+        Dim ersatzende
+        Dim ersatzkopf
+        Dim ersatzneinstart
+        Dim ersatzjastart
+        Dim ersatzjaende
+        Dim ersatzneinende
+        Dim q, r
+        Dim n, p
 
         ' Blocks of these types cannot take a decision block. Rejecting them before the counter is
         ' raised keeps refused inserts from being counted.
@@ -24,17 +20,12 @@ Partial Public Class Form1
             MsgBox("Insert not allowed!", MsgBoxStyle.OkOnly, "Insert functionblock")
             Exit Sub
         End If
-        i = 0
-        j = 0
-        ersatzbuffetlinks = 0
-        ersatzbuffet = 0
-        ersatzbuffetrechts = 0
-        ersatzrunter = 0
-        ersatzhoch = 0
-        ersatzrechts = 0
-        ersatzbuffetoben = 0
-        ersatzlinks = 0
-        ersatzbuffetunten = 0
+        ersatzkopf = 0
+        ersatzende = 0
+        ersatzjastart = 0
+        ersatzjaende = 0
+        ersatzneinstart = 0
+        ersatzneinende = 0
 
         fragenzaehler = fragenzaehler + 1
 
@@ -71,7 +62,6 @@ Partial Public Class Form1
 
 
         Markierte_Elemente.Items.Clear()
-        schritt = 0
         p = 0
         p = matrix(r, q)
 
@@ -98,7 +88,6 @@ Partial Public Class Form1
         End If
 
 
-        schritt = 0
         p = 0
         p = matrix(r + 1, q)
 
@@ -120,7 +109,6 @@ Partial Public Class Form1
             Call matrixaufbau()
 
         End If
-        schritt = 0
         p = 0
         p = matrix(r, q - 1)
 
@@ -145,7 +133,6 @@ Partial Public Class Form1
 
         End If
 
-        schritt = 0
         p = 0
         p = matrix(r, q + 1)
 
@@ -167,7 +154,6 @@ Partial Public Class Form1
 
         End If
 
-        schritt = 0
         p = 0
         p = matrix(r + 1, q - 1)
 
@@ -197,7 +183,6 @@ Partial Public Class Form1
 
         End If
 
-        schritt = 0
         p = 0
         p = matrix(r + 1, q + 1)
 
@@ -246,12 +231,12 @@ Partial Public Class Form1
             Call boxaendern(p, 1)
             Call prgtabloeschen(p)
             kopfausgetauscht = matrix(r - 1, q)
-            ersatzrunter = p
+            ersatzkopf = p
         Else
             Call elementfuellen(r, q, 2)
             ' The new element's index is read as elementanzahl. This relies on elementfuellen
             ' adding the element as the last one.
-            ersatzrunter = elementanzahl
+            ersatzkopf = elementanzahl
         End If
 
         p = matrix(r, q + 1)
@@ -260,10 +245,10 @@ Partial Public Class Form1
             elementtyp(p) = 16
             Call boxaendern(p, 16)
             Call prgtabloeschen(p)
-            ersatzrechts = p
+            ersatzjastart = p
         Else
             Call elementfuellen(r, q + 1, 16)
-            ersatzrechts = elementanzahl
+            ersatzjastart = elementanzahl
         End If
 
         p = matrix(r + 1, q + 1)
@@ -272,10 +257,10 @@ Partial Public Class Form1
             elementtyp(p) = 18
             Call boxaendern(p, 18)
             Call prgtabloeschen(p)
-            ersatzbuffetoben = p
+            ersatzjaende = p
         Else
             Call elementfuellen(r + 1, q + 1, 18)
-            ersatzbuffetoben = elementanzahl
+            ersatzjaende = elementanzahl
         End If
 
         p = matrix(r, q - 1)
@@ -284,10 +269,10 @@ Partial Public Class Form1
             elementtyp(p) = 15
             Call boxaendern(p, 15)
             Call prgtabloeschen(p)
-            ersatzlinks = p
+            ersatzneinstart = p
         Else
             Call elementfuellen(r, q - 1, 15)
-            ersatzlinks = elementanzahl
+            ersatzneinstart = elementanzahl
         End If
 
         p = matrix(r + 1, q - 1)
@@ -296,10 +281,10 @@ Partial Public Class Form1
             elementtyp(p) = 17
             Call boxaendern(p, 17)
             Call prgtabloeschen(p)
-            ersatzbuffetunten = p
+            ersatzneinende = p
         Else
             Call elementfuellen(r + 1, q - 1, 17)
-            ersatzbuffetunten = elementanzahl
+            ersatzneinende = elementanzahl
         End If
 
         p = matrix(r + 1, q)
@@ -308,10 +293,10 @@ Partial Public Class Form1
             elementtyp(p) = 12
             Call boxaendern(p, 12)
             Call prgtabloeschen(p)
-            ersatzhoch = p
+            ersatzende = p
         Else
             Call elementfuellen(r + 1, q, 12)
-            ersatzhoch = elementanzahl
+            ersatzende = elementanzahl
         End If
 
 
@@ -322,7 +307,7 @@ Partial Public Class Form1
         Call boxenordnen()
         Panel1.Refresh()
 
-        Call prgtabfrageeinfuegen(ersatzrunter, ersatzhoch, ersatzrechts, ersatzbuffetoben, ersatzlinks, ersatzbuffetunten)
+        Call prgtabfrageeinfuegen(ersatzkopf, ersatzende, ersatzjastart, ersatzjaende, ersatzneinstart, ersatzneinende)
 
 
     End Sub
@@ -331,16 +316,16 @@ Partial Public Class Form1
 
         Dim j
         Dim k
-        Dim ersatzrechts = 0
+        Dim darunter = 0
 
         ' For each empty cell in the row, a type 11 element is added when the block directly below
         ' is one of the listed types. Row suchzeile + 1 must therefore exist in the matrix.
         For j = 1 To endespalte
             If matrix(suchzeile, j) = 0 Then
-                ersatzrechts = matrix(suchzeile + 1, j)
-                If elementtyp(ersatzrechts) = 17 Or elementtyp(ersatzrechts) = 18 Or elementtyp(ersatzrechts) = 11 _
-                    Or elementtyp(ersatzrechts) = 1 Or elementtyp(ersatzrechts) = 2 Or elementtyp(ersatzrechts) = 3 Or elementtyp(ersatzrechts) = 4 _
-                     Or elementtyp(ersatzrechts) = 10 Or elementtyp(ersatzrechts) = 28 Then
+                darunter = matrix(suchzeile + 1, j)
+                If elementtyp(darunter) = 17 Or elementtyp(darunter) = 18 Or elementtyp(darunter) = 11 _
+                    Or elementtyp(darunter) = 1 Or elementtyp(darunter) = 2 Or elementtyp(darunter) = 3 Or elementtyp(darunter) = 4 _
+                     Or elementtyp(darunter) = 10 Or elementtyp(darunter) = 28 Then
 
                     Call elementfuellen(suchzeile, j, 11)
                     Call prgtabweitereinfuegen(matrix(suchzeile + 1, j), 0)

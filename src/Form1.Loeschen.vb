@@ -42,20 +42,20 @@ Partial Public Class Form1
             'Wenn auswahlelement die Frage ist: dann auch das Ende der Frage konvertieren in Liste
             'le = loop element. Das Loops-Element, das auswahlelement anghängt
             If elementtyp(auswahlelement) = 2 Then
-                Dim aussc As Object = Val(auswahlelement)
+                Dim auswahlnummer As Object = Val(auswahlelement)
                 ' This finds the table row of the selected question. It then collects the element
                 ' of each following row up to and including the "FRAGE-ENDE" row with the same
                 ' column 5 value.
                 For le = 1 To prgzeilenanzahl
-                    Dim inhallc As Object = prgtabelle(le, 1)
-                    inhallc = Val(inhallc)
-                    If aussc = inhallc Then
-                        Dim starttyp = prgtabelle(le, 5)
+                    Dim zeilenelement As Object = prgtabelle(le, 1)
+                    zeilenelement = Val(zeilenelement)
+                    If auswahlnummer = zeilenelement Then
+                        Dim blocknummer = prgtabelle(le, 5)
                         Dim czeile As Object = le
                         Do
                             czeile = czeile + 1
                             liste.Items.Add(prgtabelle(czeile, 1))
-                        Loop Until starttyp = prgtabelle(czeile, 5) And prgtabelle(czeile, 2) = "FRAGE-ENDE"
+                        Loop Until blocknummer = prgtabelle(czeile, 5) And prgtabelle(czeile, 2) = "FRAGE-ENDE"
                         Exit For
                     End If
                 Next
@@ -74,19 +74,19 @@ Partial Public Class Form1
                     Schleifenkopfoffen = Schleifenkopfoffen - 1
                 Else
                     'Wenn das Ende an einem Schleifenkopf angehängt ist, dann dort anfügen:
-                    Dim ausbereiche As Object = Val(auswahlelement)
+                    Dim auswahlnummer As Object = Val(auswahlelement)
                     ' The counter is zero here, so the rows after this end are collected up to the
                     ' "SCHLEIFE?" row with the same column 5 value.
                     For le = 1 To prgzeilenanzahl
-                        Dim inhallubd As Object = prgtabelle(le, 1)
-                        inhallubd = Val(inhallubd)
-                        If ausbereiche = inhallubd Then
-                            Dim starttyp = prgtabelle(le, 5)
+                        Dim zeilenelement As Object = prgtabelle(le, 1)
+                        zeilenelement = Val(zeilenelement)
+                        If auswahlnummer = zeilenelement Then
+                            Dim blocknummer = prgtabelle(le, 5)
                             Dim czeile As Object = le
                             Do
                                 czeile = czeile + 1
                                 liste.Items.Add(prgtabelle(czeile, 1))
-                            Loop Until starttyp = prgtabelle(czeile, 5) And prgtabelle(czeile, 2) = "SCHLEIFE?"
+                            Loop Until blocknummer = prgtabelle(czeile, 5) And prgtabelle(czeile, 2) = "SCHLEIFE?"
                             Exit For
                         End If
                     Next
@@ -150,7 +150,7 @@ Partial Public Class Form1
             Panel1.Refresh()
 
             'Nachricht, dass sichergestellt werden soll, dass zum Löschen auch eingefügt werden kann an Ort und Stelle. 
-            eingabe = MsgBox("Functionblock ist deleted! Are you sure?", 4, "Delete")
+            eingabe = MsgBox("Functionblock ist deleted! Are you sure?", MsgBoxStyle.YesNo, "Delete")
 
             ' Any answer other than Yes restores the original images and leaves without touching
             ' the file, the table or the counters.
@@ -232,9 +232,9 @@ Partial Public Class Form1
                     Dim zeileninhalt As Object = 0
                     'Zugehörige Zeile suchen (durchsuchen)
                     For j = 1 To prgzeilenanzahl
-                        Dim hitpkt As Object
-                        hitpkt = prgtabelle(j, 1)
-                        If hitpkt = actives Then
+                        Dim zeilenelement As Object
+                        zeilenelement = prgtabelle(j, 1)
+                        If zeilenelement = actives Then
                             zeileninhalt = Val(prgtabelle(j, 3))
                             Exit For
                         End If
@@ -265,11 +265,11 @@ Partial Public Class Form1
                 'Senden der Liste an zugehörige Elemente, regeln was passiert.
 
                 For i = 0 To liste.Items.Count - 1
-                    Dim bca = liste.Items(i)
+                    Dim stornoelement = liste.Items(i)
                     ' Every listed element needs a deletion number. The check after trimming stops
                     ' when one is still 0.
-                    elementstorno(bca) = elmstorno 'so bekommt Step die Nummer des Storno-Elements, das checkt AUF was ist
-                    Call prgtabaendern(bca, 99, 1) 'type auf Löschfunktion setzen!
+                    elementstorno(stornoelement) = elmstorno 'so bekommt Step die Nummer des Storno-Elements, das checkt AUF was ist
+                    Call prgtabaendern(stornoelement, 99, 1) 'type auf Löschfunktion setzen!
 
 
                 Next
@@ -285,27 +285,27 @@ Partial Public Class Form1
                 '5. Matrix leeren
                 '6. Boxen einfügen wie nach 3. 
                 '7. Ausbessern          
-                Dim xc As Object
-                Dim li = New ListBox
-                Dim co = New ListBox
+                Dim pruefspalte As Object
+                Dim zeilenliste = New ListBox
+                Dim spaltenliste = New ListBox
                 Dim b
 
                 'Liste der Zeilen und Spalten bilden. (Spalten und Zeilen in Listen umwandeln) 
 
-                li.Sorted = True
-                co.Sorted = True
-                li.Items.Clear()
-                co.Items.Clear()
+                zeilenliste.Sorted = True
+                spaltenliste.Sorted = True
+                zeilenliste.Items.Clear()
+                spaltenliste.Items.Clear()
 
                 Dim zeilenzahl As Integer = 0
                 Dim spaltenzahl As Integer = 0
                 'Zeilen- und Spaltenzahl jeweils in Listen und in Variablen mit 0-Wert auffüllen
                 For i = 0 To liste.Items.Count - 1
                     spaltenzahl = elementspalte(liste.Items(i))
-                    co.Items.Add(spaltenzahl)
+                    spaltenliste.Items.Add(spaltenzahl)
 
                     zeilenzahl = elementzeile(liste.Items(i))
-                    li.Items.Add(zeilenzahl)
+                    zeilenliste.Items.Add(zeilenzahl)
                 Next
 
                 Dim unten2 = 0
@@ -316,74 +316,74 @@ Partial Public Class Form1
                 ' The list sorts as text, so these are only seeds for the numeric scan below. For
                 ' rows 9 and 10 the order is "10", "9", so unten2 starts at 10 and the scan lowers
                 ' it to 9.
-                unten2 = li.Items(0)
-                oben2 = li.Items(li.Items.Count - 1)
-                links2 = co.Items(0)
-                rechts2 = co.Items(co.Items.Count - 1)
+                unten2 = zeilenliste.Items(0)
+                oben2 = zeilenliste.Items(zeilenliste.Items.Count - 1)
+                links2 = spaltenliste.Items(0)
+                rechts2 = spaltenliste.Items(spaltenliste.Items.Count - 1)
                 'Die Listen sind nach Text sortiert, daher kleinsten und größten Wert als Zahl bestimmen
-                For Each zahl As Object In li.Items
+                For Each zahl As Object In zeilenliste.Items
                     If zahl < unten2 Then unten2 = zahl
                     If zahl > oben2 Then oben2 = zahl
                 Next
-                For Each zahl As Object In co.Items
+                For Each zahl As Object In spaltenliste.Items
                     If zahl < links2 Then links2 = zahl
                     If zahl > rechts2 Then rechts2 = zahl
                 Next
                 'Spalten checken, leere Spalten löschen. Über die Listen
-                xc = rechts2
-                Dim fxcv As Object = 0
+                pruefspalte = rechts2
+                Dim belegt As Object = 0
                 Do
-                    fxcv = 0
+                    belegt = 0
                     For b = 1 To elementanzahl
                         ' A column counts as occupied only when an element other than types 11 and
                         ' 13 sits in it. The Do loop checks rechts2 even when it equals links2.
-                        If elementspalte(b) = xc Then
+                        If elementspalte(b) = pruefspalte Then
                             If elementtyp(b) <> 13 And elementtyp(b) <> 11 Then
-                                fxcv = fxcv + 1
+                                belegt = belegt + 1
                                 Exit For
                             End If
                         End If
                     Next
 
-                    If fxcv = 0 Then
-                        spalteloeschen(xc)
+                    If belegt = 0 Then
+                        spalteloeschen(pruefspalte)
                         'Neuen Rechts(out) Rand bestimmen: rechts - 1
                         rechts2 = rechts2 - 1
                     End If
 
-                    xc = xc - 1
-                Loop While xc >= links2
+                    pruefspalte = pruefspalte - 1
+                Loop While pruefspalte >= links2
                 'Boxen übersichtlich ordnen
                 boxenordnen()
                 Boxenzeigen()
                 Panel1.Refresh()
 
                 'Zeilen checken, leere Zeilen löschen. Über die Listen
-                Dim lxcv
-                lxcv = oben2
+                Dim pruefzeile
+                pruefzeile = oben2
                 Do
-                    'mit lxcv auf die Liste zugreifen, welche Zahlen drin sind (zeilenzahlen). 
-                    fxcv = 0
+                    'mit pruefzeile auf die Liste zugreifen, welche Zahlen drin sind (zeilenzahlen). 
+                    belegt = 0
                     For b = 1 To elementanzahl
                         ' Rows use the same rule as columns, walking from oben2 down to unten2.
                         ' Each removed row lowers oben2 by one.
-                        If elementzeile(b) = lxcv Then
+                        If elementzeile(b) = pruefzeile Then
                             If elementtyp(b) <> 13 And elementtyp(b) <> 11 Then
-                                fxcv = fxcv + 1
+                                belegt = belegt + 1
                                 Exit For
                             End If
                         End If
                     Next
 
-                    If fxcv = 0 Then
-                        zeileloeschen(lxcv)
+                    If belegt = 0 Then
+                        zeileloeschen(pruefzeile)
                         oben2 = oben2 - 1
                         'Neuen Oben-Rand finden. Oben - 1.
                     End If
 
                     'eine Zahl runterzählen
-                    lxcv = lxcv - 1
-                Loop While lxcv >= unten2
+                    pruefzeile = pruefzeile - 1
+                Loop While pruefzeile >= unten2
 
                 'Boxen übersichtlich ordnen
                 boxenordnen()
@@ -394,7 +394,7 @@ Partial Public Class Form1
                 'Checken, ob alle Stornoelemente eine Stornonummer haben. Wichtig
                 For i = 0 To liste.Items.Count - 1
                     If elementstorno(liste.Items(i)) = 0 Then
-                        Dim caas = liste.Items(i)
+                        Dim ohnestorno = liste.Items(i)
                         Stop
                     Else
 

@@ -96,7 +96,6 @@ Partial Public Class Form1
         '--------------------------------------------------------------------------------------------------------'
         Dim element
         Dim suchspalte
-        Dim suchtyp
         Dim suchzeile
 
         ' ReDim without Preserve clears the grid; an empty cell compares equal to 0 and counts as
@@ -108,12 +107,10 @@ Partial Public Class Form1
 
             ' Cancelled elements are left out, so their cells stay empty.
             If elementstorno(element) = 0 Then
-                ' suchspalte holds the element number and suchtyp its column here.
-                suchspalte = element
-                suchtyp = elementspalte(suchspalte)
-                suchzeile = elementzeile(suchspalte)
+                suchspalte = elementspalte(element)
+                suchzeile = elementzeile(element)
                 ' If two elements share a cell, the higher number wins.
-                matrix(suchzeile, suchtyp) = suchspalte
+                matrix(suchzeile, suchspalte) = element
             Else
 
             End If
@@ -125,12 +122,11 @@ Partial Public Class Form1
     '--------------------------------------------------------------------------------------------------------'
     Private Sub elementfuellen(ByVal neuzeile, ByVal neuspalte, ByVal neutyp)
         '--------------------------------------------------------------------------------------------------------'
-        Dim i
         ' The new element's number is the new count; all parallel arrays grow together, and its
         ' elementstorno entry starts at 0.
         elementanzahl = elementanzahl + 1
 
-        ReDim Preserve elementspalte(elementanzahl), elementzeile(elementanzahl), elementtyp(elementanzahl), i(elementanzahl), elementstorno(elementanzahl)
+        ReDim Preserve elementspalte(elementanzahl), elementzeile(elementanzahl), elementtyp(elementanzahl), elementstorno(elementanzahl)
         elementspalte(elementanzahl) = neuspalte
         elementzeile(elementanzahl) = neuzeile
         elementtyp(elementanzahl) = neutyp
@@ -141,83 +137,84 @@ Partial Public Class Form1
     Private Sub prgtabanweinfuegen()
         '--------------------------------------------------------------------------------------------------------'
         Dim i
-        Dim t1 As Object
-        Dim t2 As Object
+        Dim zeilenelement As Object
+        Dim auswahlnummer As Object
         Dim z
         Dim a As Object   'Anfang
         Dim e As Object  'Ende
         Dim ganzeanweisungen As Object
-        Dim ak
-        Dim uz
-        Dim nz
-        Dim tt(prgzeilenanzahl, 5)
+        Dim altezeilenanzahl
+        Dim zielzeile
+        Dim einfuegezeile
+        Dim zwischentabelle(prgzeilenanzahl, 5)
 
         For z = 1 To prgzeilenanzahl
 
 
-            tt(z, 1) = prgtabelle(z, 1)
-            tt(z, 2) = prgtabelle(z, 2)
-            tt(z, 3) = prgtabelle(z, 3)
-            tt(z, 4) = prgtabelle(z, 4)
-            tt(z, 5) = prgtabelle(z, 5)
+            zwischentabelle(z, 1) = prgtabelle(z, 1)
+            zwischentabelle(z, 2) = prgtabelle(z, 2)
+            zwischentabelle(z, 3) = prgtabelle(z, 3)
+            zwischentabelle(z, 4) = prgtabelle(z, 4)
+            zwischentabelle(z, 5) = prgtabelle(z, 5)
 
 
         Next z
 
-        ak = prgzeilenanzahl
+        altezeilenanzahl = prgzeilenanzahl
         prgzeilenanzahl = prgzeilenanzahl + 1
         ReDim prgtabelle(prgzeilenanzahl, 5)
 
 
-        t2 = Val(auswahlelement)
+        auswahlnummer = Val(auswahlelement)
 
         ' Without a matching row the table is left as it was.
-        For z = 1 To ak
+        For z = 1 To altezeilenanzahl
 
-            t1 = tt(z, 1)
-            t1 = Val(t1)
-            If t2 = t1 Then
+            zeilenelement = zwischentabelle(z, 1)
+            zeilenelement = Val(zeilenelement)
+            If auswahlnummer = zeilenelement Then
                 'verschieben'
-                uz = prgzeilenanzahl
-                nz = z
-                ' Shifts rows nz..ak down by one, from the bottom up. Example: with 4 rows and a
-                ' match at z = 2, rows 2..4 move to 3..5 and the new statement takes row 2.
-                For i = ak To nz Step -1
+                zielzeile = prgzeilenanzahl
+                einfuegezeile = z
+                ' Shifts rows einfuegezeile..altezeilenanzahl down by one, from the bottom up.
+                ' Example: with 4 rows and a match at z = 2, rows 2..4 move to 3..5 and the new
+                ' statement takes row 2.
+                For i = altezeilenanzahl To einfuegezeile Step -1
 
 
-                    prgtabelle(uz, 1) = tt(i, 1)
-                    prgtabelle(uz, 2) = tt(i, 2)
-                    prgtabelle(uz, 3) = tt(i, 3)
-                    prgtabelle(uz, 4) = tt(i, 4)
-                    prgtabelle(uz, 5) = tt(i, 5)
-                    uz = uz - 1
+                    prgtabelle(zielzeile, 1) = zwischentabelle(i, 1)
+                    prgtabelle(zielzeile, 2) = zwischentabelle(i, 2)
+                    prgtabelle(zielzeile, 3) = zwischentabelle(i, 3)
+                    prgtabelle(zielzeile, 4) = zwischentabelle(i, 4)
+                    prgtabelle(zielzeile, 5) = zwischentabelle(i, 5)
+                    zielzeile = zielzeile - 1
                 Next i
 
-                prgtabelle(nz, 1) = elementanzahl
-                prgtabelle(nz, 2) = "ANWEISUNG"
-                prgtabelle(nz, 3) = 0
-                prgtabelle(nz, 4) = 0
-                prgtabelle(nz, 5) = anweisungszaehler
+                prgtabelle(einfuegezeile, 1) = elementanzahl
+                prgtabelle(einfuegezeile, 2) = "ANWEISUNG"
+                prgtabelle(einfuegezeile, 3) = 0
+                prgtabelle(einfuegezeile, 4) = 0
+                prgtabelle(einfuegezeile, 5) = anweisungszaehler
 
-                For i = nz - 1 To 1 Step -1
-                    prgtabelle(i, 1) = tt(i, 1)
-                    prgtabelle(i, 2) = tt(i, 2)
-                    prgtabelle(i, 3) = tt(i, 3)
-                    prgtabelle(i, 4) = tt(i, 4)
-                    prgtabelle(i, 5) = tt(i, 5)
+                For i = einfuegezeile - 1 To 1 Step -1
+                    prgtabelle(i, 1) = zwischentabelle(i, 1)
+                    prgtabelle(i, 2) = zwischentabelle(i, 2)
+                    prgtabelle(i, 3) = zwischentabelle(i, 3)
+                    prgtabelle(i, 4) = zwischentabelle(i, 4)
+                    prgtabelle(i, 5) = zwischentabelle(i, 5)
                 Next i
 
 
                 ' Column 3 links to the next row's element: the new row takes over its
                 ' predecessor's link, and the predecessor now points to the new element.
-                prgtabelle(nz, 3) = prgtabelle(nz - 1, 3)
-                prgtabelle(nz - 1, 3) = elementanzahl
+                prgtabelle(einfuegezeile, 3) = prgtabelle(einfuegezeile - 1, 3)
+                prgtabelle(einfuegezeile - 1, 3) = elementanzahl
 
                 Exit For
                 '----------------------------------------------------
             End If
         Next
-        If prgtabelle(1, 1) Is Nothing Then prgtabelle = tt : prgzeilenanzahl = ak
+        If prgtabelle(1, 1) Is Nothing Then prgtabelle = zwischentabelle : prgzeilenanzahl = altezeilenanzahl
         prgtabpruefen()
     End Sub
     '--------------------------------------------------------------------------------------------------------'

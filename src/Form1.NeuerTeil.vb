@@ -132,27 +132,27 @@ Partial Public Class Form1
         ' objbibnummer stays 0.
         FileOpen(1, installationspfad + "\bib\OBJBIB.txt", OpenMode.Input)
 
-        Dim allerobjnumme
+        Dim allerobjnummer
         Dim allerobjname
         Dim allerobjtyp
 
-        allerobjnumme = ""
+        allerobjnummer = ""
         allerobjname = ""
         allerobjtyp = ""
 
         Dim objbibnummer As Object = 0
         Do
 
-            allerobjnumme = LineInput(1)
+            allerobjnummer = LineInput(1)
             allerobjname = LineInput(1)
             allerobjtyp = LineInput(1)
             If allerobjname = typsuche Then
-                objbibnummer = allerobjnumme
+                objbibnummer = allerobjnummer
 
                 Exit Do
             End If
 
-        Loop Until EOF(1) = True Or objbibnummer = allerobjnumme
+        Loop Until EOF(1) = True Or objbibnummer = allerobjnummer
 
 
         ' File number 1 is reused for the second file, so it must be closed first.
@@ -194,8 +194,8 @@ Partial Public Class Form1
         Dim neueobjekt
         Dim neueereignis
         Dim neuesub
-        Dim neuezaehlerteil1
-        Dim neuezaehlerteil2
+        Dim vorhanden
+        Dim eintrag
         neueobjekt = Me.cbObjektWahl.SelectedItem
         neueereignis = Me.cbEreigniswahl.SelectedItem
         neuesub = ""
@@ -213,17 +213,17 @@ Partial Public Class Form1
         Else
 
 
-            neuezaehlerteil1 = 0
-            neuezaehlerteil2 = 0
+            vorhanden = 0
+            eintrag = 0
             ' The body runs before the test, so ComboBox1 must hold at least one item.
             Do
 
-                If neuesub = Me.ComboBox1.Items.Item(neuezaehlerteil2) Then
-                    neuezaehlerteil1 = 1
+                If neuesub = Me.ComboBox1.Items.Item(eintrag) Then
+                    vorhanden = 1
                 End If
-                neuezaehlerteil2 += 1
-            Loop Until neuezaehlerteil2 > Me.ComboBox1.Items.Count - 1
-            If neuezaehlerteil1 = 0 Then
+                eintrag += 1
+            Loop Until eintrag > Me.ComboBox1.Items.Count - 1
+            If vorhanden = 0 Then
 
 
                 subzaehler += 1

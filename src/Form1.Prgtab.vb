@@ -98,18 +98,18 @@ Partial Public Class Form1
     ' tabelle ist fehlerhaft
     Private Sub prgtabpruefen()
         Dim izaehl1, izaehl2
-        Dim some
+        Dim gefunden
         ' One message is shown for each number from 1 to elementanzahl that is missing from column
         ' 1.
         For izaehl1 = 1 To elementanzahl Step 1
-            some = 0
+            gefunden = 0
             For izaehl2 = 1 To elementanzahl Step 1
                 If izaehl1 = prgtabelle(izaehl2, 1) Then
-                    some = 1
+                    gefunden = 1
                     Exit For
                 End If
             Next
-            If some = 0 Then
+            If gefunden = 0 Then
                 MessageBox.Show("Programmzeile fuer " & Str(izaehl1) & " fehlt")
             End If
         Next

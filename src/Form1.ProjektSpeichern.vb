@@ -1,7 +1,6 @@
 Partial Public Class Form1
     Inherits Form
 
-    Private a As Object
 
 #Region "Menue"
 
@@ -98,39 +97,39 @@ Partial Public Class Form1
 
     End Sub
     Private Sub projektnamenfeststellen(ByRef namemitpfad As Object, ByRef name As Object)
-        Dim efad, RVzaehler, pfadname As Object
+        Dim laenge, trennstelle, pfadname As Object
         '---------------- Pfad abrennen
         pfadname = namemitpfad
-        RVzaehler = 0
-        efad = Len(pfadname)
+        trennstelle = 0
+        laenge = Len(pfadname)
         ' Drops the first character until no backslash or slash is left, leaving only the file
         ' name: "C:\p\motor.alkm" and "/p/motor.alkm" become "motor.alkm".
         Do
-            RVzaehler = InStr(pfadname, "\") + InStr(pfadname, "/")
-            efad = Len(pfadname)
-            If RVzaehler <> 0 Then
-                pfadname = Mid(pfadname, 2, efad - 1)
+            trennstelle = InStr(pfadname, "\") + InStr(pfadname, "/")
+            laenge = Len(pfadname)
+            If trennstelle <> 0 Then
+                pfadname = Mid(pfadname, 2, laenge - 1)
             End If
-        Loop Until RVzaehler = 0
+        Loop Until trennstelle = 0
         '---------------- Punkt und Endung abrennen
         Do
-            RVzaehler = InStr(pfadname, ".")
-            efad = Len(pfadname)
-            If RVzaehler <> 0 Then
-                pfadname = Mid(pfadname, 1, efad - 1)
+            trennstelle = InStr(pfadname, ".")
+            laenge = Len(pfadname)
+            If trennstelle <> 0 Then
+                pfadname = Mid(pfadname, 1, laenge - 1)
             End If
-        Loop Until RVzaehler = 0
+        Loop Until trennstelle = 0
         name = pfadname
     End Sub
     Private Sub dateinamensplitten(ByRef datei As Object, ByRef bsname As Object, ByRef endung As Object)
-        Dim RVzaehler, efad As Object
-        RVzaehler = 0
-        efad = 0
+        Dim trennstelle, laenge As Object
+        trennstelle = 0
+        laenge = 0
         ' Splits at the first dot: "motor.alkm" gives bsname "motor" and endung "alkm".
-        RVzaehler = InStr(datei, ".")
-        efad = Len(datei) - RVzaehler
-        endung = Mid(datei, RVzaehler + 1, efad)
-        bsname = Mid(datei, 1, Len(datei) - efad - 1)
+        trennstelle = InStr(datei, ".")
+        laenge = Len(datei) - trennstelle
+        endung = Mid(datei, trennstelle + 1, laenge)
+        bsname = Mid(datei, 1, Len(datei) - laenge - 1)
     End Sub
 
 #End Region
@@ -209,7 +208,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub schleifenkopfeinfuegen()
-        Dim i, verschiebung, typ As Object, j, l As Object
+        Dim i, verschiebung, ele As Object, j, l As Object
         ' Only one loop head may be open at a time; any nonzero value refuses the insert.
         If Schleifenkopfoffen = 0 Then
             If elementtyp(auswahlelement) = 9 Or _
@@ -242,9 +241,9 @@ Partial Public Class Form1
                     verschiebung = elementzeile(auswahlelement)
                     endezeile = endezeile + 1
                     ' Element indices run from 1 to elementanzahl.
-                    For typ = 1 To elementanzahl
-                        If elementzeile(typ) >= verschiebung Then
-                            elementzeile(typ) = elementzeile(typ) + 1
+                    For ele = 1 To elementanzahl
+                        If elementzeile(ele) >= verschiebung Then
+                            elementzeile(ele) = elementzeile(ele) + 1
                         End If
                     Next
                     Call elementfuellen(elementzeile(auswahlelement) - 1, elementspalte(auswahlelement), 3)

@@ -69,7 +69,7 @@ Partial Public Class Form1
     ''' element with balanced type 2 and type 12 elements in between.
     ''' </summary>
     Private Sub schleifenendeeinfuegen()
-        Dim schleifenkopfelm As Object, korrekt, tab, summe_anzahl_verzweigungen
+        Dim schleifenkopfelm As Object, korrekt, ele, summe_anzahl_verzweigungen
         If Schleifenkopfoffen <> 0 Then
             ' Reset so that a column left over from an earlier call cannot end the scan early.
             ' Only a type 3 element met during the scan sets it.
@@ -124,11 +124,11 @@ Partial Public Class Form1
                     zeile1 = elementzeile(auswahlelement)
                     endezeile = endezeile + 1
                     'schleifenkopfeinfügeposition um eins nach unten verschieben
-                    For tab = 1 To elementanzahl
+                    For ele = 1 To elementanzahl
                         ' Example: a selection in row 7 moves to row 8 along with everything at or
                         ' below it, which frees row 7 for the new type 4 element.
-                        If elementzeile(tab) >= zeile1 Then elementzeile(tab) = elementzeile(tab) + 1
-                    Next tab
+                        If elementzeile(ele) >= zeile1 Then elementzeile(ele) = elementzeile(ele) + 1
+                    Next ele
                     elementfuellen(elementzeile(auswahlelement) - 1, elementspalte(auswahlelement), 4)
                     initialboxen()
                     boxenordnen()
@@ -232,13 +232,13 @@ Partial Public Class Form1
             Boxenzeigen()
             matrixaufbau()
         Else
-            Dim tab, zeile1
+            Dim ele, zeile1
             zeile1 = elementzeile(auswahlelement)
             endezeile = endezeile + 1
             'subeinfügeposition um eins nach unten verschieben
-            For tab = 1 To elementanzahl
-                If elementzeile(tab) >= zeile1 Then elementzeile(tab) = elementzeile(tab) + 1
-            Next tab
+            For ele = 1 To elementanzahl
+                If elementzeile(ele) >= zeile1 Then elementzeile(ele) = elementzeile(ele) + 1
+            Next ele
             elementfuellen(elementzeile(auswahlelement) - 1, elementspalte(auswahlelement), 28)
             initialboxen()
             boxenordnen()

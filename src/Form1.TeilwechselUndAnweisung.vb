@@ -165,7 +165,7 @@ Partial Public Class Form1
     Private Sub subwechselausfuehren()
         'Function wird im rahmen eines eigentlich allgemeinen programmdurchlaufes ausgeführt, 
         'Pfad vorbelegen
-        Dim datei As String, ret, control
+        Dim datei As String, ret, nummer
         ' The file name is <projektname>-<sub>.ALKPT. Example: sub 3 gives "...-3.ALKPT"; Trim
         ' drops the leading space that Str puts before a positive number.
         datei = installationspfad + "\projects\" + projektname
@@ -211,16 +211,16 @@ Partial Public Class Form1
             ReDim elementstorno(elementanzahl)
 
             Do
-                control = Val(readFile.ReadLine)
+                nummer = Val(readFile.ReadLine)
 
-                elementzeile(control) = Val(readFile.ReadLine)
-                elementspalte(control) = Val(readFile.ReadLine)
-                elementtyp(control) = Val(readFile.ReadLine)
-                elementstorno(control) = 0
+                elementzeile(nummer) = Val(readFile.ReadLine)
+                elementspalte(nummer) = Val(readFile.ReadLine)
+                elementtyp(nummer) = Val(readFile.ReadLine)
+                elementstorno(nummer) = 0
                 ' The loop ends only on the record whose number equals elementanzahl, so that
                 ' record must come last in the file; records may come in any order before it. A
                 ' file that ends before it goes to the default chart.
-                If (control = elementanzahl) Then Exit Do
+                If (nummer = elementanzahl) Then Exit Do
                 If readFile.EndOfStream Then Throw New EndOfStreamException()
 
             Loop
@@ -232,14 +232,14 @@ Partial Public Class Form1
             prgzeilenanzahl = Val(readFile.ReadLine)
             ' Rows 1 to prgzeilenanzahl and columns 1 to 5 are used; index 0 stays empty.
             ReDim prgtabelle(prgzeilenanzahl, 5)
-            For control = 1 To prgzeilenanzahl
+            For nummer = 1 To prgzeilenanzahl
                 ' Table cells keep the raw text from the file; initialisieren stores numbers in
                 ' the same columns.
-                prgtabelle(control, 1) = readFile.ReadLine
-                prgtabelle(control, 2) = readFile.ReadLine
-                prgtabelle(control, 3) = readFile.ReadLine
-                prgtabelle(control, 4) = readFile.ReadLine
-                prgtabelle(control, 5) = readFile.ReadLine
+                prgtabelle(nummer, 1) = readFile.ReadLine
+                prgtabelle(nummer, 2) = readFile.ReadLine
+                prgtabelle(nummer, 3) = readFile.ReadLine
+                prgtabelle(nummer, 4) = readFile.ReadLine
+                prgtabelle(nummer, 5) = readFile.ReadLine
             Next
             readFile.Close()
 
@@ -257,12 +257,12 @@ Partial Public Class Form1
 
     Private Sub anweisungeinfuegen()
 
-        Dim control, link, ele
+        Dim antwort, einfuegezeile, ele
 
         'PRUEFEN OB DIESES ELEMENT SO BEARBEITET WERDEN KANN... VERZWEIGUNGEN und SCHLEIFEN koennen nicht EINFACH so eingefügt werden --> DAS WOLLEN WIR EINEN FEHLER MACHEN(ANWENDER UEBEN BRAV ZU SEIN:))
         If (elementtyp(auswahlelement) = 9) Or (elementtyp(auswahlelement) = 15) Or (elementtyp(auswahlelement) = 16) Or _
         (elementtyp(auswahlelement) = 13) Or (elementtyp(auswahlelement) = 12) Then
-            control = MsgBox("Insert not allowed!", MsgBoxStyle.OkOnly, "Insert functionblock")
+            antwort = MsgBox("Insert not allowed!", MsgBoxStyle.OkOnly, "Insert functionblock")
         Else
 
 
@@ -290,7 +290,7 @@ Partial Public Class Form1
                 Call matrixaufbau()
             Else
                 'Merken wo element eingefügt wird zeile/spalte
-                link = elementzeile(auswahlelement)
+                einfuegezeile = elementzeile(auswahlelement)
                 'Anzahl der Zeilen erhöhen um 1
                 endezeile = endezeile + 1
                 'Element in neue matrix übertragen
@@ -301,7 +301,7 @@ Partial Public Class Form1
                     ' Every element at or below the selected row moves down one, including the
                     ' selected element itself. Example: selected at row 5 becomes row 6, and the
                     ' new statement is filled in at row 5.
-                    If elementzeile(ele) >= link Then elementzeile(ele) = elementzeile(ele) + 1
+                    If elementzeile(ele) >= einfuegezeile Then elementzeile(ele) = elementzeile(ele) + 1
                 Next
                 'ein anweisungstyp ist weiterhin frei für entsprechend anwendung
                 'Elementfüllen 
