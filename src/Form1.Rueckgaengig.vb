@@ -173,7 +173,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub RueckgaengigStornoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RueckgaengigStornoToolStripMenuItem.Click
-        Dim alkattribut, letzteid, titem, nitem, letzteaktion
+        Dim alkattribut, logtyp, logmarke, logelement, lognachfolger
         Dim elmnummer
         Dim zeile
         Dim dateinamets
@@ -199,21 +199,21 @@ Partial Public Class Form1
 
         Try
             Dim fsichs = New StreamReader(dateinamesichs)
-            Dim textzeie As String
+            Dim lognummer As String
             ' The .ALKS file is read in records of five lines. Records of the element in elmstorno
             ' are not copied, and a "STORNO" record among them restores the element named in its
             ' second line to the type in its third.
             Do
-                textzeie = fsichs.ReadLine()
-                nitem = fsichs.ReadLine()
-                letzteid = fsichs.ReadLine()
-                letzteaktion = fsichs.ReadLine()
-                titem = fsichs.ReadLine()
-                elmnummer = Val(textzeie)
+                lognummer = fsichs.ReadLine()
+                logelement = fsichs.ReadLine()
+                logtyp = fsichs.ReadLine()
+                lognachfolger = fsichs.ReadLine()
+                logmarke = fsichs.ReadLine()
+                elmnummer = Val(lognummer)
                 If elmnummer = elmstorno Then
-                    If titem = "STORNO" Then
-                        stornozielelement = Val(nitem)
-                        zielelementtyp = Val(letzteid)
+                    If logmarke = "STORNO" Then
+                        stornozielelement = Val(logelement)
+                        zielelementtyp = Val(logtyp)
                         elementstorno(stornozielelement) = 0
                         elementtyp(stornozielelement) = zielelementtyp
                         ' Deleting removed the element's row when nothing else stood in it, so the
@@ -236,16 +236,16 @@ Partial Public Class Form1
                 Else
                     ' VB compares Nothing as an empty string, so both end of file and an empty
                     ' first line skip writing the record.
-                    If textzeie <> Nothing Then
-                        PrintLine(1, textzeie)
-                        PrintLine(1, nitem)
-                        PrintLine(1, letzteid)
-                        PrintLine(1, letzteaktion)
-                        PrintLine(1, titem)
+                    If lognummer <> Nothing Then
+                        PrintLine(1, lognummer)
+                        PrintLine(1, logelement)
+                        PrintLine(1, logtyp)
+                        PrintLine(1, lognachfolger)
+                        PrintLine(1, logmarke)
                     End If
 
                 End If
-            Loop While textzeie IsNot Nothing
+            Loop While lognummer IsNot Nothing
             fsichs.Close()
 
         Catch ex As Exception
