@@ -6,14 +6,14 @@ Partial Public Class Form1
             Fehlerlisteneintrag("Please insert line/choose functionblock!")
         Else
             Dim pos_ListBox2 As New System.Drawing.Point
-            Dim hi As Object
-            hi = defboxzeile(defaktuellebox)
-            If hi = 0 Then
-                hi = 1 'für tastaturversion, da es keine klick-ereignisse gibt und somit die anklicktefunktion 0 war
+            Dim boxzeile As Object
+            boxzeile = defboxzeile(defaktuellebox)
+            If boxzeile = 0 Then
+                boxzeile = 1 'für tastaturversion, da es keine klick-ereignisse gibt und somit die anklicktefunktion 0 war
             End If
             ' If several function boxes sit on the line, the last one found sets aktuellefunktion.
             For i = 1 To anzbox 'Textboxen durchsuchen
-                If defboxzeile(i) = hi And defboxkz(i) = 2 Then
+                If defboxzeile(i) = boxzeile And defboxkz(i) = 2 Then
                     defbox(i).Focus() 'Textbox anwählen und Focus auf Textbox setzen
                     defbox(i).Select()
                     aktuellefunktion = defbox(i).Text

@@ -134,13 +134,13 @@ Partial Public Class Form1
                 End If
                 'Zeilnzeiger in normalen Formeln oder in Zeilnzeigern hochzählen
                 'Normale Formeln/Textfelder prüfen 
-                Dim aktualefunktion
-                aktualefunktion = Val(defbox(i).Text)
+                Dim zeilenwert
+                zeilenwert = Val(defbox(i).Text)
                 ' Line-number boxes (kz 1) are renumbered together with defboxzeile. With the
                 ' current line at 3, "5" becomes "6".
-                If defboxkz(i) = 1 And aktualefunktion >= defaktuellezeile Then  'Typkz, Textbox kann nur 1 sein
-                    aktualefunktion = aktualefunktion + 1
-                    defbox(i).Text = aktualefunktion
+                If defboxkz(i) = 1 And zeilenwert >= defaktuellezeile Then  'Typkz, Textbox kann nur 1 sein
+                    zeilenwert = zeilenwert + 1
+                    defbox(i).Text = zeilenwert
                 End If
 
 
@@ -148,8 +148,8 @@ Partial Public Class Form1
             ' The copied line moves down with the others, so a further paste copies it again.
             If kopierzeile >= defaktuellezeile Then kopierzeile = kopierzeile + 1
             'Zeilnzeiger in Zeilnzeigern hochzählen
-            Dim ystelle, aktuellerwert, neuerwert, laength
-            ystelle = ""
+            Dim anfangszeichen, aktuellerwert, neuerwert, laenge
+            anfangszeichen = ""
             aktuellerwert = 0
             neuerwert = ""
             ' This loop runs to the new anzbox, so references inside the pasted boxes are shifted
@@ -157,10 +157,10 @@ Partial Public Class Form1
             ' "#5" and "#2" stays.
             For i = 1 To anzbox
                 If defboxkz(i) = 3 Then  'Zeilwertbox 
-                    ystelle = Mid(defbox(i).Text, 1, 1)
-                    If ystelle = "#" Then
-                        laength = Len(defbox(i).Text)
-                        aktuellerwert = Val(Mid(defbox(i).Text, 2, laength - 1))
+                    anfangszeichen = Mid(defbox(i).Text, 1, 1)
+                    If anfangszeichen = "#" Then
+                        laenge = Len(defbox(i).Text)
+                        aktuellerwert = Val(Mid(defbox(i).Text, 2, laenge - 1))
                         If aktuellerwert >= defaktuellezeile Then
                             neuerwert = "#" & aktuellerwert + 1
                             defbox(i).Text = neuerwert

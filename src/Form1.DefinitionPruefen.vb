@@ -6,7 +6,7 @@ Partial Public Class Form1
 
     Private Sub btneueZeile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btneueZeile.Click
 
-        Dim i, neuwert, stringhilf, posHash, zeilennummer, hilf, funktionszeile, kleinezeile, posfunktion, minzeile
+        Dim i, neuwert, anfangszeichen, verweiszeile, zeilennummer, hilf, funktionszeile, kleinezeile, posfunktion, minzeile
 
 #Region "Lines will be newly counted in the following part! #"
 
@@ -100,18 +100,18 @@ Partial Public Class Form1
             defboxspalte(anzbox - i + 1) = 6 - i
         Next
 
-        stringhilf = ""
-        posHash = 0
+        anfangszeichen = ""
+        verweiszeile = 0
         zeilennummer = "" 'hier steht die nächstgrößere Zeile drin, in der der Wert verkant wird.
         For i = 1 To anzbox
             If defboxkz(i) = 3 Then 'Zusatzbox 
-                stringhilf = Mid(defbox(i).Text, 1, 1)
+                anfangszeichen = Mid(defbox(i).Text, 1, 1)
 
-                If stringhilf = "#" Then
+                If anfangszeichen = "#" Then
                     hilf = Len(defbox(i).Text) - 1
-                    posHash = Val(Mid(defbox(i).Text, 2, hilf))
-                    If posHash >= defaktuellezeile Then
-                        zeilennummer = "#" & posHash + 1
+                    verweiszeile = Val(Mid(defbox(i).Text, 2, hilf))
+                    If verweiszeile >= defaktuellezeile Then
+                        zeilennummer = "#" & verweiszeile + 1
                         defbox(i).Text = zeilennummer
                     End If
                 End If
@@ -307,7 +307,7 @@ Partial Public Class Form1
 
     Private Sub pruefenZeilenverweis(ByVal pruefbox As Integer)
 
-        Dim vergleich, ascwert, positionsstring, returnwert, Fehlerstatus, verweiszeile, reziprozeit
+        Dim vergleich, ascwert, positionsstring, returnwert, Fehlerstatus, verweiszeile
         Dim fehlerzaehler, position, i, maxbox, hilfsstring, fehlerstatus1, lbizeile
 
         vergleich = defbox(pruefbox).Text
@@ -320,7 +320,6 @@ Partial Public Class Form1
 
         fehlerzaehler = 0
         ascwert = 0
-        reziprozeit = 0
 
         'hier wird zählen, ob alle Zeichen zahlen sind
         For i = 1 To Len(hilfsstring)
@@ -381,7 +380,7 @@ Partial Public Class Form1
     Private Sub parametertypauswahl(ByVal parametertyp As String)
 
 
-        Dim FarbeA, FontName, TypeName
+        Dim farbe, schrift, dateiname
         Dim breite, hoehe, posx As Integer
         Dim posy As Integer
         Dim Rechteck As Rectangle
@@ -394,8 +393,8 @@ Partial Public Class Form1
         Select Case parametertyp
             Case "FARBE"
                 If ColorDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
-                FarbeA = ColorDialog1.Color()
-                defbox(defaktuellebox).Text = FarbeA.ToString
+                farbe = ColorDialog1.Color()
+                defbox(defaktuellebox).Text = farbe.ToString
             Case "POINT"
                 ' A point gets a fixed default, written as "x;y".
                 defbox(defaktuellebox).Text = "100;100"
@@ -410,15 +409,15 @@ Partial Public Class Form1
                 ListBoxparametertyp.Visible = True
             Case "SCHRIFT"
                 If FontDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
-                FontName = FontDialog1.Font()
-                defbox(defaktuellebox).Text = FontName.ToString
+                schrift = FontDialog1.Font()
+                defbox(defaktuellebox).Text = schrift.ToString
             Case "ICON"
                 OpenFileDialog1.FileName = ""
                 OpenFileDialog1.Title = "ueberschrift"
                 OpenFileDialog1.Filter = "*ico|*.ico"
                 If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
-                TypeName = OpenFileDialog1.FileName
-                defbox(defaktuellebox).Text = TypeName
+                dateiname = OpenFileDialog1.FileName
+                defbox(defaktuellebox).Text = dateiname
             Case "GROESSE"
                 ' The primary screen size is written in the same "a;b" form, for example
                 ' "1920;1080".

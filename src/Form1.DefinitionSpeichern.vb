@@ -8,15 +8,15 @@ Partial Public Class Form1
     '***********************************************************************************************************************************************************************************
     Private Sub definitionspeichern(typ, nummer)
         Dim datei As String = installationspfad + "\projects\" + projektname
-        Dim suchsub
-        Dim suchnummer
+        Dim subnummer
+        Dim elementnummer
         Dim dateihandle As IO.StreamWriter
-        suchsub = Trim(Str(aktuellessub))
-        suchnummer = Trim(Str(nummer))
+        subnummer = Trim(Str(aktuellessub))
+        elementnummer = Trim(Str(nummer))
         ' Example: sub 3, number 7, type "def" gives
         ' installationspfad\projects\projektname-3-7.def. Trim drops the leading space Str puts
         ' before a positive number.
-        datei = datei & "-" + suchsub + "-" + suchnummer + "." + typ
+        datei = datei & "-" + subnummer + "-" + elementnummer + "." + typ
         '************************************************************************************
         dateihandle = New IO.StreamWriter(datei)
         '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -142,14 +142,14 @@ Partial Public Class Form1
     '*************************************************************************************************
     '*************************************************************************************************
     Private Sub ListBox2_SelectedIndexChanged1(sender As Object, e As EventArgs) Handles ListBox2.SelectedIndexChanged
-        Dim langertext
-        Dim zeile
-        langertext = ListBox2.SelectedItem
+        Dim auswahl
+        Dim merkbox
+        auswahl = ListBox2.SelectedItem
         ' Kept so focus returns to the box that received the entry, even if appending a row
         ' changed defaktuellebox.
-        zeile = defaktuellebox
+        merkbox = defaktuellebox
         ' The close entry only hides the list and writes nothing into the box.
-        If langertext = "Close            X" Then
+        If auswahl = "Close            X" Then
             ListBox2.Visible = False
         Else
             defbox(defaktuellebox).Text = ListBox2.SelectedItem
@@ -159,7 +159,7 @@ Partial Public Class Form1
             If defboxzeile(defaktuellebox) = maxzeile Then Call letztezeileeinfuegen()
         End If
         labelfehlermeldung.Text = ""
-        defaktuellebox = zeile
+        defaktuellebox = merkbox
         defbox(defaktuellebox).Focus()
         defbox(defaktuellebox).Select()
     End Sub

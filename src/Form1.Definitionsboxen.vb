@@ -5,20 +5,20 @@ Partial Public Class Form1
 
         Dim quellObjekt As TextBox
         quellObjekt = sender
-        Dim takt As Object
-        takt = quellObjekt.Tag
+        Dim boxindex As Object
+        boxindex = quellObjekt.Tag
         Dim i
         Dim laenge As Object = 0
 
-        Dim eindex As Object
+        Dim cursorpos As Object
 
 
         ' Right arrow at the end of the text sends TAB, so the caret leaves the box only once it
         ' cannot move further right. The next box is the one with the next TabIndex.
-        If e.KeyCode = 39 Then 'Pfeil rechts
-            eindex = defbox(takt).SelectionStart
-            laenge = Len(defbox(takt).Text)
-            If eindex >= laenge Then
+        If e.KeyCode = Keys.Right Then 'Pfeil rechts
+            cursorpos = defbox(boxindex).SelectionStart
+            laenge = Len(defbox(boxindex).Text)
+            If cursorpos >= laenge Then
                 SendKeys.Send("{TAB}")
             End If
 
@@ -26,112 +26,112 @@ Partial Public Class Form1
         End If
 
         ' Left arrow at position 0 sends Shift+TAB, the mirror of the right-arrow rule.
-        If e.KeyCode = 37 Then 'Pfeil links
-            eindex = defbox(takt).SelectionStart
-            laenge = Len(defbox(takt).Text)
-            If eindex = 0 Then
+        If e.KeyCode = Keys.Left Then 'Pfeil links
+            cursorpos = defbox(boxindex).SelectionStart
+            laenge = Len(defbox(boxindex).Text)
+            If cursorpos = 0 Then
                 SendKeys.Send("+{TAB}")
             End If
 
 
         End If
 
-        If e.KeyCode = 38 Then 'Pfeil hoch
+        If e.KeyCode = Keys.Up Then 'Pfeil hoch
 
 
-            Dim qbzeile As Object = defaktuellezeile - 1 'eins runter
-            eindex = defbox(takt).SelectionStart
+            Dim zielzeile As Object = defaktuellezeile - 1 'eins runter
+            cursorpos = defbox(boxindex).SelectionStart
             Dim teilstring As Object
-            teilstring = Mid(defbox(takt).Text, 1, eindex)
-            laenge = TextRenderer.MeasureText(teilstring, defbox(takt).Font).Width
-            Dim qbpos As Object
-            qbpos = defbox(takt).Location.X + laenge
+            teilstring = Mid(defbox(boxindex).Text, 1, cursorpos)
+            laenge = TextRenderer.MeasureText(teilstring, defbox(boxindex).Font).Width
+            Dim cursorx As Object
+            cursorx = defbox(boxindex).Location.X + laenge
 
-            Dim vorher(anzbox)
-            Dim nacher(anzbox)
+            Dim linkerrand(anzbox)
+            Dim rechterrand(anzbox)
             ' Only boxes in the target row get edge positions; the closest left or right edge to
-            ' the caret's position qbpos decides which box receives focus. Without a target row
+            ' the caret's position cursorx decides which box receives focus. Without a target row
             ' the focus stays.
             For i = 1 To anzbox
-                If defboxzeile(i) = qbzeile Then
-                    vorher(i) = defbox(i).Location.X
-                    nacher(i) = vorher(i) + defbox(i).Width
+                If defboxzeile(i) = zielzeile Then
+                    linkerrand(i) = defbox(i).Location.X
+                    rechterrand(i) = linkerrand(i) + defbox(i).Width
                 End If
 
             Next
 
             Dim diff As Object = 0
             Dim mindiff = 99999
-            Dim mini = takt
+            Dim zielbox = boxindex
 
             ' The strict less-than keeps the lowest index on equal distances. mindiff starts at
             ' 99999, so the first distance in the target row always replaces it.
             For i = 1 To anzbox
-                If defboxzeile(i) <> qbzeile Then Continue For
-                diff = Math.Abs(qbpos - vorher(i))
+                If defboxzeile(i) <> zielzeile Then Continue For
+                diff = Math.Abs(cursorx - linkerrand(i))
                 If diff < mindiff Then
                     mindiff = diff
-                    mini = i
+                    zielbox = i
 
                 End If
 
 
-                diff = Math.Abs(qbpos - nacher(i))
+                diff = Math.Abs(cursorx - rechterrand(i))
                 If diff < mindiff Then
                     mindiff = diff
-                    mini = i
+                    zielbox = i
 
                 End If
 
             Next
-            defbox(mini).Select()
+            defbox(zielbox).Select()
 
         End If
 
-        If e.KeyCode = 40 Then 'Pfeil runter
+        If e.KeyCode = Keys.Down Then 'Pfeil runter
 
 
-            Dim qbzeile As Object = defaktuellezeile + 1 'eins hoch
-            eindex = defbox(takt).SelectionStart
+            Dim zielzeile As Object = defaktuellezeile + 1 'eins hoch
+            cursorpos = defbox(boxindex).SelectionStart
             Dim teilstring As Object
-            teilstring = Mid(defbox(takt).Text, 1, eindex)
-            laenge = TextRenderer.MeasureText(teilstring, defbox(takt).Font).Width
-            Dim qbpos As Object
-            qbpos = defbox(takt).Location.X + laenge
+            teilstring = Mid(defbox(boxindex).Text, 1, cursorpos)
+            laenge = TextRenderer.MeasureText(teilstring, defbox(boxindex).Font).Width
+            Dim cursorx As Object
+            cursorx = defbox(boxindex).Location.X + laenge
 
-            Dim vorher(anzbox)
-            Dim nacher(anzbox)
+            Dim linkerrand(anzbox)
+            Dim rechterrand(anzbox)
             For i = 1 To anzbox
-                If defboxzeile(i) = qbzeile Then
-                    vorher(i) = defbox(i).Location.X
-                    nacher(i) = vorher(i) + defbox(i).Width
+                If defboxzeile(i) = zielzeile Then
+                    linkerrand(i) = defbox(i).Location.X
+                    rechterrand(i) = linkerrand(i) + defbox(i).Width
                 End If
 
             Next
 
             Dim diff As Object = 0
             Dim mindiff = 99999
-            Dim mini = takt
+            Dim zielbox = boxindex
 
             For i = 1 To anzbox
-                If defboxzeile(i) <> qbzeile Then Continue For
-                diff = Math.Abs(qbpos - vorher(i))
+                If defboxzeile(i) <> zielzeile Then Continue For
+                diff = Math.Abs(cursorx - linkerrand(i))
                 If diff < mindiff Then
                     mindiff = diff
-                    mini = i
+                    zielbox = i
 
                 End If
 
 
-                diff = Math.Abs(qbpos - nacher(i))
+                diff = Math.Abs(cursorx - rechterrand(i))
                 If diff < mindiff Then
                     mindiff = diff
-                    mini = i
+                    zielbox = i
 
                 End If
 
             Next
-            defbox(mini).Select()
+            defbox(zielbox).Select()
 
         End If
 
@@ -332,37 +332,37 @@ Partial Public Class Form1
         ' rows 40 apart.
         pos.X = 10
         pos.Y = 120
-        Dim termstorno = 0
+        Dim boxnummer = 0
         Dim spalte
         Dim zeile
 
         For zeile = 1 To 999
             For spalte = 1 To 99
-                termstorno = hilfstab(zeile, spalte)
+                boxnummer = hilfstab(zeile, spalte)
                 ' The first empty cell ends the row and returns X to the left margin.
                 If hilfstab(zeile, spalte) = 0 Then
                     pos.X = 10
                     Exit For
 
                 End If
-                If defboxkz(termstorno) = 1 Then
-                    boxueberschrift(termstorno).Visible = False
+                If defboxkz(boxnummer) = 1 Then
+                    boxueberschrift(boxnummer).Visible = False
                 End If
-                If defboxkz(termstorno) = 1 And defboxstorno(termstorno) > 0 Then
+                If defboxkz(boxnummer) = 1 And defboxstorno(boxnummer) > 0 Then
                     Exit For
                 End If
 
 
-                If defboxstorno(termstorno) > 0 Then
-                    defbox(termstorno).Visible = False
-                    boxueberschrift(termstorno).Visible = False
+                If defboxstorno(boxnummer) > 0 Then
+                    defbox(boxnummer).Visible = False
+                    boxueberschrift(boxnummer).Visible = False
                 Else
 
                     pos.Y = pos.Y - 15
-                    boxueberschrift(termstorno).Location = pos
+                    boxueberschrift(boxnummer).Location = pos
                     pos.Y = pos.Y + 15
-                    defbox(termstorno).Location = pos
-                    pos.X = pos.X + defbox(termstorno).Width + 5
+                    defbox(boxnummer).Location = pos
+                    pos.X = pos.X + defbox(boxnummer).Width + 5
 
                 End If
 
@@ -403,7 +403,7 @@ Partial Public Class Form1
         Next
     End Sub
 
-    Private Sub OBERFLaeCHEICONS()
+    Private Sub OBERFLAECHEICONS()
 
     End Sub
 

@@ -16,14 +16,13 @@ Partial Public Class Form1
     '   Parametervariablen für Objekt-Filter
     '**************************************************************************************************
 
-    Dim f As Object
 #End Region
 
 #Region "OBJEKT-FILTER"
 
     Private Sub objFilterbutton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles objFilterbutton.Click
 
-        Dim lzunterschied, zdurchl, j
+        Dim gefiltertezeile, zdurchl, j
         '   alte Listanz. auf Medienebene entfernen
         For zdurchl = 1 To objlistanzcount Step 1
             ' Cells from the previous run are removed first; objlistanzcount still holds their
@@ -106,8 +105,8 @@ Partial Public Class Form1
                 objlistanz(objliste).Width = objspaltknopf(j).Width + 4
                 ' A walks the matching rows from 0, and Val turns the stored list entry back into
                 ' the row number in objtab.
-                lzunterschied = Val(gefiltertezeilen.Items.Item(A))
-                objlistanz(objliste).Text = objtab(lzunterschied, j)
+                gefiltertezeile = Val(gefiltertezeilen.Items.Item(A))
+                objlistanz(objliste).Text = objtab(gefiltertezeile, j)
                 objliste = objliste + 1
                 Panel7.Refresh()
             Next
@@ -147,7 +146,7 @@ Partial Public Class Form1
 #End Region
 
 #Region "ELEMENTEBEARBEITEN"
-    Private Sub OBERFLaeCHE()
+    Private Sub OBERFLAECHE()
 
     End Sub
 
@@ -274,7 +273,7 @@ Partial Public Class Form1
 
         '	2002/6.3.2	Objekt-Typ Elemente steuern: feld "obtyp" prüfen
 
-        Dim strasseimport, strasseexport As String
+        Dim quellpfad, zielpfad As String
         Dim obtyp As Long
         ' The type checked is that of the copied element, not of the highlighted place.
         obtyp = elementtyp(zukopierendeselm)
@@ -284,24 +283,24 @@ Partial Public Class Form1
                 ' elementanzahl as that call leaves it.
                 Call anweisungeinfuegen()
                 '   Strassen einlesen und alkat-Datei einkopieren
-                strasseimport = installationspfad + "\projects\" + projektname
-                strasseexport = installationspfad + "\projects\" + projektname
+                quellpfad = installationspfad + "\projects\" + projektname
+                zielpfad = installationspfad + "\projects\" + projektname
                 Dim zukopierendes, zukopierende, objekt As Object
                 zukopierende = Trim(Str(aktuellessub))
                 zukopierendes = Trim(Str(zukopierendeselm))
                 objekt = ".ALKAT"
                 ' For sub 2 and copied element 7 the name ends in -2-7.ALKAT, the element's own
                 ' definition file, and Windows name matching ignores case.
-                strasseimport = strasseimport & "-" + zukopierende + "-" + zukopierendes + objekt
-                strasseexport = strasseexport & "-" + zukopierende + "-" + Trim(Str(elementanzahl)) + ".ALKAT"
+                quellpfad = quellpfad & "-" + zukopierende + "-" + zukopierendes + objekt
+                zielpfad = zielpfad & "-" + zukopierende + "-" + Trim(Str(elementanzahl)) + ".ALKAT"
                 Dim odir, dateiname As Object
-                odir = strasseimport
+                odir = quellpfad
                 dateiname = Dir(odir)
                 If dateiname <> "" Then
                     ' Dir returns only the file name, so the projects folder is put in front
                     ' again. When nothing matches, the statement is inserted without a copied
                     ' definition file. An existing target file is overwritten.
-                    File.Copy(installationspfad + "\projects\" + dateiname, strasseexport, True)
+                    File.Copy(installationspfad + "\projects\" + dateiname, zielpfad, True)
                 End If
                 Call alkpspeichern(aktuellessub)
             Case Else
@@ -315,18 +314,18 @@ Partial Public Class Form1
 
     End Sub
     Private Sub bedingungspeichern(ByVal art As Object, ByVal nummer As Object)
-        Dim strasse As String = installationspfad + "\projects\" + projektname
-        Dim zukopierendes, zukopierende As Object
-        zukopierendes = Trim(Str(aktuellessub))
-        zukopierende = Trim(Str(nummer))
+        Dim pfad As String = installationspfad + "\projects\" + projektname
+        Dim subnummer, elementnummer As Object
+        subnummer = Trim(Str(aktuellessub))
+        elementnummer = Trim(Str(nummer))
         ' With projektname "demo", sub 2 and nummer 5 this gives
         ' <installationspfad>\projects\demo-2-5.ALKBT. Str puts a leading space before positive
         ' numbers, which Trim removes.
-        strasse = strasse & "-" + zukopierendes + "-" + zukopierende + "." + "ALKBT"   'ALKBT = ALK Bedingungstext
+        pfad = pfad & "-" + subnummer + "-" + elementnummer + "." + "ALKBT"   'ALKBT = ALK Bedingungstext
         Dim schreiber As StreamWriter                                                   ' Bedingungstextdatei anlegen
         ' A StreamWriter opened with only a path replaces an existing file, so the previous
         ' condition for this number is overwritten.
-        schreiber = New StreamWriter(strasse)
+        schreiber = New StreamWriter(pfad)
         schreiber.WriteLine(tbBedingung1.Text)                                          'Zeile in Datei schreiben
         ' SelectedIndex is written as a number, and -1 is stored when no comparison is selected.
         ' bedingungladen reads the three lines back in this order.
@@ -411,7 +410,7 @@ Partial Public Class Form1
         'Aufruf von anderer Sub: [Form1_Resize / SubModul.vb], [Form1_Load / SubModul.vb]
         ' Boxenneuarrangieren: Ab Bildrand Überschreitung Integration des Nachfolger-/ Vorlaufer-elements
         '-----------------------------------------------------------------------------------------------------------------------------------
-        Dim zdurchl, e, f, g As Object     '	Boxentracing, Boxenzeile, Boxenzähler, Boxenspalte
+        Dim zdurchl, boxenzeile, boxenzaehler, boxenspalte As Object     '	Boxentracing, Boxenzeile, Boxenzähler, Boxenspalte
 
         '===================================================================================================================================
         'Aufbau der Boxendefinitionen anhand der Anzahl Boxen. Es werden Textboxen angelegt, definiert und jede Box eine eigene Überschrift
@@ -447,45 +446,45 @@ Partial Public Class Form1
         'Es werden während der Steuerbox alle Boxen durchgearbeitet und die jeweilige Ordnung erteilt.
         '===================================================================================================================================
 
-        f = 0                                       '   Sync Defboxparameter und Boxenaufbau, Vergabe Spaltenanzahl
-        e = 1                                       '   aktuelle Boxenzeile
-        g = 0                                       '   Anzahl der Boxenspalten
+        boxenzaehler = 0                            '   Sync Defboxparameter und Boxenaufbau, Vergabe Spaltenanzahl
+        boxenzeile = 1                              '   aktuelle Boxenzeile
+        boxenspalte = 0                             '   Anzahl der Boxenspalten
         pos.X = 10
         ' The body runs before the test, so anzbox must be at least 1. With 0, the first pass
         ' already writes index 1 of arrays sized to 0.
         Do
-            f = f + 1                               '   Anzahl Box weiterdrehen
-            defboxzeile(f) = e
-            g = g + 1
-            defboxspalte(f) = g
+            boxenzaehler = boxenzaehler + 1         '   Anzahl Box weiterdrehen
+            defboxzeile(boxenzaehler) = boxenzeile
+            boxenspalte = boxenspalte + 1
+            defboxspalte(boxenzaehler) = boxenspalte
             ' The first box of each row shows the row number and is read-only; only the second box
             ' gets the f(x) heading.
-            If defboxspalte(f) = 1 Then
-                defboxkz(f) = 1
-                defbox(f).Width = 25
-                defbox(f).TextAlign = HorizontalAlignment.Right
-                defbox(f).ReadOnly = True
-                defbox(f).BackColor = Color.LightGray
-                defbox(f).BorderStyle = BorderStyle.FixedSingle
-                defbox(f).Text = e
+            If defboxspalte(boxenzaehler) = 1 Then
+                defboxkz(boxenzaehler) = 1
+                defbox(boxenzaehler).Width = 25
+                defbox(boxenzaehler).TextAlign = HorizontalAlignment.Right
+                defbox(boxenzaehler).ReadOnly = True
+                defbox(boxenzaehler).BackColor = Color.LightGray
+                defbox(boxenzaehler).BorderStyle = BorderStyle.FixedSingle
+                defbox(boxenzaehler).Text = boxenzeile
             End If
-            If defboxspalte(f) = 2 Then
-                defboxkz(f) = 2
-                defbox(f).Width = 100
-                boxueberschrift(f).Text = "f(x)"
+            If defboxspalte(boxenzaehler) = 2 Then
+                defboxkz(boxenzaehler) = 2
+                defbox(boxenzaehler).Width = 100
+                boxueberschrift(boxenzaehler).Text = "f(x)"
             End If
-            If defboxspalte(f) > 2 Then
-                defboxkz(f) = 3
-                defbox(f).Width = 100
+            If defboxspalte(boxenzaehler) > 2 Then
+                defboxkz(boxenzaehler) = 3
+                defbox(boxenzaehler).Width = 100
             End If
             ' Rows break after boxes 5, 10, 15 and 20, so a row holds five boxes: the row number
             ' box, the f(x) box and three more. Box 7 lands in row 2, column 2. Boxes past 20 all
             ' stay in row 4, with columns 6, 7 and so on.
-            If f = 5 Or f = 10 Or f = 15 Or f = 20 Then
-                e = e + 1
-                g = 0
+            If boxenzaehler = 5 Or boxenzaehler = 10 Or boxenzaehler = 15 Or boxenzaehler = 20 Then
+                boxenzeile = boxenzeile + 1
+                boxenspalte = 0
             End If
-        Loop Until f = anzbox
+        Loop Until boxenzaehler = anzbox
         ' maxzeile is set to 4 whatever anzbox is.
         maxzeile = 4                            '   Anzahl der Boxenzeilen
     End Sub
