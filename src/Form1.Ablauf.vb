@@ -15,21 +15,20 @@ Partial Public Class Form1
         ' Keeps its value between clicks. While it is zero or more, a click only selects that
         ' ComboBox1 entry and returns without stepping: first the part, then START, after which
         ' the run steps on.
-        Static sb As Object = -1
+        Static anzuzeigendessub As Object = -1
         ' Keeps its value between clicks. 3 follows the normal successor column; 4 follows the
         ' other one, chosen when a condition leaves schalterrl at 0.
-        Static spung As Object = 3
-        Dim ins, lko, freg, lin, verb As Object
-        Dim helfstr1, helfstr2, helfstr3 As String
-        Dim b, y, o, z1, a As Object
-        Dim wor, summe As Object
-        Dim zw1 As Object
-        If sb >= 0 Then
-            ComboBox1.SelectedIndex = sb
-            sb = IIf(sb > 0, 0, -1)
+        Static sprung As Object = 3
+        Dim feld1, feld2, feld3, feld4, feld5 As Object
+        Dim dateiname As String
+        Dim teilnummer, elementnummer As Object
+        Dim subnummer, summe As Object
+        If anzuzeigendessub >= 0 Then
+            ComboBox1.SelectedIndex = anzuzeigendessub
+            anzuzeigendessub = IIf(anzuzeigendessub > 0, 0, -1)
             Exit Sub
         End If
-        ' After a comment symbol (type 10) this click restores its normal image and ends the run.
+        ' After STOP (type 10) this click restores its normal image and ends the run.
         ' The following click starts again at element 1.
         If Debugmodus = 2 Then
             boxen(debugelement).Image = symbol(10).Image
@@ -56,42 +55,42 @@ Partial Public Class Form1
             'angepasste erstellung der arbeitstabelle
 
             ReDim abltab(elementanzahl, 5)
-            Dim doppelspeicher As Object = 0
+            Dim zeilenelement As Object = 0
             For lw = 1 To elementanzahl  'befullen der ausgabestpalte
                 ' Rows are placed by the element number in column 1, not by read order. A number
                 ' above elementanzahl throws; with a duplicate the later row wins and the skipped
                 ' number's row stays empty.
-                doppelspeicher = prgtabelle(lw, 1)
-                abltab(doppelspeicher, 1) = prgtabelle(lw, 1)
-                abltab(doppelspeicher, 2) = prgtabelle(lw, 2)
-                abltab(doppelspeicher, 3) = prgtabelle(lw, 3)
-                abltab(doppelspeicher, 4) = prgtabelle(lw, 4)
-                abltab(doppelspeicher, 5) = prgtabelle(lw, 5)
+                zeilenelement = prgtabelle(lw, 1)
+                abltab(zeilenelement, 1) = prgtabelle(lw, 1)
+                abltab(zeilenelement, 2) = prgtabelle(lw, 2)
+                abltab(zeilenelement, 3) = prgtabelle(lw, 3)
+                abltab(zeilenelement, 4) = prgtabelle(lw, 4)
+                abltab(zeilenelement, 5) = prgtabelle(lw, 5)
             Next
 
             ''************************************************************************************
-            Dim g As String = "------------"
+            Dim striche As String = "------------"
             ' Output mode overwrites the file at every run start, and channel 1 must not already
             ' be open here.
             FileOpen(1, installationspfad + "\abltab.txt", OpenMode.Output) ' Trommel oeffnen
 
             For lw = 1 To elementanzahl
-                ins = Str(abltab(lw, 1))
+                feld1 = Str(abltab(lw, 1))
                 ' Each field is padded to 12 characters with dashes, e.g. Str(7) = " 7" plus 10
                 ' dashes. Str adds a leading space for non-negative numbers. A field longer than
                 ' 12 makes the Mid length negative, which throws.
-                ins += Mid(g, 1, 12 - Len(ins))
+                feld1 += Mid(striche, 1, 12 - Len(feld1))
                 ' Column 2 is padded without Str, so it gets no leading space.
-                lko = abltab(lw, 2)
-                lko += Mid(g, 1, 12 - Len(lko))
-                freg = Str(abltab(lw, 3))
-                freg += Mid(g, 1, 12 - Len(freg))
-                lin = Str(abltab(lw, 4))
-                lin += Mid(g, 1, 12 - Len(lin))
-                verb = Str(abltab(lw, 5))
-                verb += Mid(g, 1, 12 - Len(verb))
+                feld2 = abltab(lw, 2)
+                feld2 += Mid(striche, 1, 12 - Len(feld2))
+                feld3 = Str(abltab(lw, 3))
+                feld3 += Mid(striche, 1, 12 - Len(feld3))
+                feld4 = Str(abltab(lw, 4))
+                feld4 += Mid(striche, 1, 12 - Len(feld4))
+                feld5 = Str(abltab(lw, 5))
+                feld5 += Mid(striche, 1, 12 - Len(feld5))
                 '**********************************************************
-                summe = ins + lko + freg + lin + verb
+                summe = feld1 + feld2 + feld3 + feld4 + feld5
                 ' WriteLine puts the string in double quotes.
                 WriteLine(1, summe)
             Next
@@ -185,22 +184,22 @@ Partial Public Class Form1
             End Select
 
 
-            ' Column spung of abltab holds the number of the next element, so this line is the
-            ' actual step. spung was set to 3 or 4 by the previous step.
-            debugelement = abltab(debugelement, spung)
+            ' Column sprung of abltab holds the number of the next element, so this line is the
+            ' actual step. sprung was set to 3 or 4 by the previous step.
+            debugelement = abltab(debugelement, sprung)
             Select Case elementtyp(debugelement)
                 'die taste hat noch funktionstyp 1, also wird an einer 1 hochgefetzt
                 Case 1
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(101).Image
                     ' The file name is project-ComboBox1 index-element.ALKAT, e.g. index 0 and
                     ' element 5 give "-0-5.ALKAT". Trim removes the space Str adds.
-                    helfstr1 = installationspfad + "\projects\" + projektname
-                    b = Trim(Str(ComboBox1.SelectedIndex))
-                    o = Trim(Str(debugelement))
-                    helfstr1 = helfstr1 & ("-" + b + "-" + o + "." + "ALKAT")
-                    If File.Exists(helfstr1) Then
-                        Call alkaladen(helfstr1)
+                    dateiname = installationspfad + "\projects\" + projektname
+                    teilnummer = Trim(Str(ComboBox1.SelectedIndex))
+                    elementnummer = Trim(Str(debugelement))
+                    dateiname = dateiname & ("-" + teilnummer + "-" + elementnummer + "." + "ALKAT")
+                    If File.Exists(dateiname) Then
+                        Call alkaladen(dateiname)
                         Call anweisungenabarbeiten()
                     Else
                         ' With no saved statements, 20 empty entry boxes are built.
@@ -211,27 +210,27 @@ Partial Public Class Form1
                         Panel2.Refresh()
                     End If
                 Case 15
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(115).Image
                 Case 2
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(102).Image
-                    helfstr2 = installationspfad + "\projects\" + projektname
-                    z1 = Trim(Str(ComboBox1.SelectedIndex))
-                    zw1 = Trim(Str(debugelement))
-                    helfstr2 = helfstr2 & ("-" + z1 + "-" + zw1 + "." + "ALKBT")
+                    dateiname = installationspfad + "\projects\" + projektname
+                    teilnummer = Trim(Str(ComboBox1.SelectedIndex))
+                    elementnummer = Trim(Str(debugelement))
+                    dateiname = dateiname & ("-" + teilnummer + "-" + elementnummer + "." + "ALKBT")
 
-                    If File.Exists(helfstr2) Then
+                    If File.Exists(dateiname) Then
                         schalterrl = 0
-                        Call bedingungladen(helfstr2)
+                        Call bedingungladen(dateiname)
                         Call bedingungenabarbeiten()
                         If schalterrl = 0 Then
-                            spung = 4
+                            sprung = 4
                         End If
                     Else
                         tbBedingung1.Text = ""
                         tbBedingung2.Text = ""
-                        ' Without a saved condition spung stays 3, so the next step follows column
+                        ' Without a saved condition sprung stays 3, so the next step follows column
                         ' 3.
                         cbVergleich.SelectedIndex = 1
                     End If
@@ -243,24 +242,24 @@ Partial Public Class Form1
                     btBedingung2.Visible = True
                     ltruefalse.Visible = True
                 Case 3
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(103).Image
                 Case 4
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(104).Image
-                    helfstr3 = installationspfad + "\projects\" + projektname
-                    y = Trim(Str(ComboBox1.SelectedIndex))
-                    a = Trim(Str(debugelement))
+                    dateiname = installationspfad + "\projects\" + projektname
+                    teilnummer = Trim(Str(ComboBox1.SelectedIndex))
+                    elementnummer = Trim(Str(debugelement))
                     ' Type 4 reads the same .ALKBT file kind as type 2.
-                    helfstr3 = helfstr3 & ("-" + y + "-" + a + "." + "ALKBT")
-                    If File.Exists(helfstr3) Then
+                    dateiname = dateiname & ("-" + teilnummer + "-" + elementnummer + "." + "ALKBT")
+                    If File.Exists(dateiname) Then
                         ' Cleared first so a value left by an earlier condition does not choose
                         ' the branch.
                         schalterrl = 0
-                        Call bedingungladen(helfstr3)
+                        Call bedingungladen(dateiname)
                         Call bedingungenabarbeiten()
                         If schalterrl = 0 Then
-                            spung = 4
+                            sprung = 4
                         End If
                     Else
                         tbBedingung1.Text = ""
@@ -274,45 +273,45 @@ Partial Public Class Form1
                     btBedingung2.Visible = True
                     ltruefalse.Visible = True
                 Case 9
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(109).Image
                 Case 10
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(110).Image
                 Case 16
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(116).Image
                 Case 11
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(111).Image
                 Case 17
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(117).Image
                 Case 18
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(118).Image
                 Case 12
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(112).Image
                 Case 13
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(113).Image
                 Case 28
-                    spung = 3
+                    sprung = 3
                     boxen(debugelement).Image = symbol(128).Image
 
 
                     ' Setting -1 first makes the following assignment a real change, so
                     ' SelectedIndexChanged is raised even when the same entry was shown before.
                     cbsubwahl.SelectedIndex = -1
-                    wor = 0
-                    wor = abltab(debugelement, 4)
+                    subnummer = 0
+                    subnummer = abltab(debugelement, 4)
                     ' Here column 4 holds a 1-based subroutine number, while cbsubwahl is 0-based.
-                    cbsubwahl.SelectedIndex = wor - 1
-                    ' sb gets the 1-based number, so ComboBox1 later receives wor while cbsubwahl
-                    ' received wor - 1. For example, column 4 = 3 gives cbsubwahl index 2 and
-                    ' ComboBox1 index 3.
-                    sb = wor
+                    cbsubwahl.SelectedIndex = subnummer - 1
+                    ' anzuzeigendessub gets the 1-based number, so ComboBox1 later receives
+                    ' subnummer while cbsubwahl received subnummer - 1. For example, column 4 = 3
+                    ' gives cbsubwahl index 2 and ComboBox1 index 3.
+                    anzuzeigendessub = subnummer
                     cbsubwahl.Visible = True
                     btsubanzeigen.Visible = True
 
@@ -320,7 +319,7 @@ Partial Public Class Form1
         End If
         Boxenzeigen()
         Panel1.Refresh()
-        ' For a comment symbol the next click goes through the Debugmodus = 2 branch and ends the
+        ' For STOP (type 10) the next click goes through the Debugmodus = 2 branch and ends the
         ' run.
         If elementtyp(debugelement) = 10 Then
             Debugmodus = 2    ' im modus "comment" warten bis alle boxen gelöscht sind

@@ -10,13 +10,13 @@ Partial Public Class Form1
 
         Dim laufzahl, stellezaehler
         Dim zeile
-        Dim objektyp, zeilenzaehler, knot, objektname
+        Dim objektyp, zeilenzaehler, objektbereich, objektname
 
         laufzahl = 0
         zeile = ""
         objektname = ""
         objektyp = ""
-        knot = ""
+        objektbereich = ""
 
         runvarzaehl = 0
         runbutzaehl = 0
@@ -28,7 +28,7 @@ Partial Public Class Form1
         FileOpen(1, dateimitnamen, OpenMode.Input)
 
         ' File layout: a count of event lines, those lines, then a count of objects with three
-        ' lines each (name, type, knot). Blocks repeat until end of file.
+        ' lines each (name, type, objektbereich). Blocks repeat until end of file.
         Do
             ' Val gives 0 for an empty or non-numeric line, so no lines are skipped then.
             subzaehler = Val(LineInput(1))
@@ -42,15 +42,15 @@ Partial Public Class Form1
             For zeilenzaehler = 1 To Val(laufzahl) Step 1
                 objektname = LineInput(1)
                 objektyp = LineInput(1)
-                knot = LineInput(1)
+                objektbereich = LineInput(1)
                 If objektyp = "Surface" Then
                     ' With several surfaces the last one read names the run window.
                     runfenstertext = objektname
                 End If
                 If objektyp = "Variable" Then
                     runvarzaehl = runvarzaehl + 1
-                    ' Variables are stored as knot.name; all lists fill from index 1.
-                    runvarnam(runvarzaehl) = knot + "." + objektname
+                    ' Variables are stored as objektbereich.name; all lists fill from index 1.
+                    runvarnam(runvarzaehl) = objektbereich + "." + objektname
                 End If
                 If objektyp = "Label" Then
                     runlabzaehl = runlabzaehl + 1
@@ -82,7 +82,7 @@ Partial Public Class Form1
         Dim dateimitnamen
         dateimitnamen = installationspfad + "\projects\" + projektname + ".ALKMT"
 
-        Dim knot, eventtyp
+        Dim ereignisobjekt, eventtyp
         Dim stellezaehler, pos
         Dim zeile
 
@@ -90,13 +90,13 @@ Partial Public Class Form1
         subzaehler = Val(LineInput(1))
 
         If subzaehler > 0 Then
-            ' An event part is named knot.eventtyp and is split at the first dot; a part added by
-            ' name has no dot and is not split.
+            ' An event part is named ereignisobjekt.eventtyp and is split at the first dot; a part
+            ' added by name has no dot and is not split.
             For stellezaehler = 1 To subzaehler Step 1
                 zeile = LineInput(1) 'variablen auslesen
                 pos = InStr(zeile, ".")
                 If pos > 0 Then
-                    knot = Mid(zeile, 1, pos - 1)
+                    ereignisobjekt = Mid(zeile, 1, pos - 1)
                     eventtyp = Mid(zeile, pos + 1, Len(zeile) - pos)
                 End If
             Next
@@ -110,7 +110,7 @@ Partial Public Class Form1
         listlaufzeitfehler.Width = 100
         Dim dateimitnamen As String
 
-        Dim anweisungstoken, zeile, gesamtanweisungen, anweisung, i, j, k, zeilenzaehler, variablentoken
+        Dim anweisungstoken, zeile, gesamtanweisungen, anweisung, i, j, k, zeilenzaehler, funktionstoken
         Dim i1
         i1 = 1
 
@@ -166,7 +166,7 @@ Partial Public Class Form1
 
             'ab hier die anweisungen prüfen und auf verschiedene funtionen links und rechts der anweisung verzweigen
             zeilenzaehler = zeilenzaehler + 1
-            variablentoken = runtab(zeilenzaehler)
+            funktionstoken = runtab(zeilenzaehler)
             runparamzahl = runtab(zeilenzaehler + 1)
 
             k = zeilenzaehler + 1
@@ -182,7 +182,7 @@ Partial Public Class Form1
 
             ' Unknown commands do nothing, but their record is still skipped by its parameter
             ' count.
-            Select Case variablentoken
+            Select Case funktionstoken
 
                 Case "SHOWSURF"
                     runzeigfenster(anweisung)
@@ -261,13 +261,13 @@ Partial Public Class Form1
                     runlabel(i) = New Label
                     runfenster.Controls.Add(runlabel(i))
                     runlabel(i).Text = runlabnam(i)
-                    Dim ausrechtsx = 5
+                    Dim abstandlinks = 5
                     ' Every shown object goes one row of 25 lower. The counter starts unset, which
                     ' counts as zero, so the first object sits at Y = 25 and the third at Y = 75.
-                    Dim obenrechts = 25 * fensterzeilenzaehler
+                    Dim abstandoben = 25 * fensterzeilenzaehler
 
-                    anzeigepunkt.X = ausrechtsx
-                    anzeigepunkt.Y = obenrechts
+                    anzeigepunkt.X = abstandlinks
+                    anzeigepunkt.Y = abstandoben
                     runlabel(i).Location = anzeigepunkt
 
                     Exit Sub
@@ -280,11 +280,11 @@ Partial Public Class Form1
                     fensterzeilenzaehler = fensterzeilenzaehler + 1
                     runfenster.Controls.Add(runbox(i))
                     runbox(i).Text = runboxnam(i)
-                    Dim ausrechtsx = 5
-                    Dim obenrechts = 25 * fensterzeilenzaehler
+                    Dim abstandlinks = 5
+                    Dim abstandoben = 25 * fensterzeilenzaehler
 
-                    anzeigepunkt.X = ausrechtsx
-                    anzeigepunkt.Y = obenrechts
+                    anzeigepunkt.X = abstandlinks
+                    anzeigepunkt.Y = abstandoben
                     runbox(i).Location = anzeigepunkt
 
                     Exit Sub
@@ -296,11 +296,11 @@ Partial Public Class Form1
                     fensterzeilenzaehler = fensterzeilenzaehler + 1
                     runfenster.Controls.Add(runbutton(i))
                     runbutton(i).Text = runbutnam(i)
-                    Dim ausrechtsx = 5
-                    Dim obenrechts = 25 * fensterzeilenzaehler
+                    Dim abstandlinks = 5
+                    Dim abstandoben = 25 * fensterzeilenzaehler
 
-                    anzeigepunkt.X = ausrechtsx
-                    anzeigepunkt.Y = obenrechts
+                    anzeigepunkt.X = abstandlinks
+                    anzeigepunkt.Y = abstandoben
                     runbutton(i).Location = anzeigepunkt
 
                     Exit For

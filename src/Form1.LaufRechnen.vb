@@ -9,13 +9,13 @@ Partial Public Class Form1
     Private Sub bedingungenabarbeiten()
         listlaufzeitfehler.Width = 100
         Panel3.Controls.Add(listlaufzeitfehler)
-        Dim _subtagname As Object
+        Dim elementnummer As Object
         Dim arbeitspfad As String = installationspfad + "\projects\" + projektname
-        Dim tageinzelbausteininhalt As Object
-        tageinzelbausteininhalt = Trim(Str(ComboBox1.SelectedIndex))
-        _subtagname = Trim(Str(debugelement))
+        Dim teilnummer As Object
+        teilnummer = Trim(Str(ComboBox1.SelectedIndex))
+        elementnummer = Trim(Str(debugelement))
         ' Index 2 and element 5 give ...\projects\<project>-2-5.ALKBT.
-        arbeitspfad = arbeitspfad & "-" + tageinzelbausteininhalt + "-" + _subtagname + "." + "ALKBT"
+        arbeitspfad = arbeitspfad & "-" + teilnummer + "-" + elementnummer + "." + "ALKBT"
         Dim bedvariable = ""
         Dim bedwert2 = ""
         Dim bedvergleich = ""
@@ -41,12 +41,12 @@ Partial Public Class Form1
         If Val(bedvariable) <> 0 Then 'Prüfen ob die Variable eine Zahl ist
             bedvariableinhalt = Val(bedvariable)
         Else
-            Dim _variablenname As Object
-            _variablenname = "global"
+            Dim variablenbereich As Object
+            variablenbereich = "global"
             If aktuellessub > 0 Then
-                _variablenname = ComboBox1.Items(aktuellessub)
+                variablenbereich = ComboBox1.Items(aktuellessub)
             End If
-            bedvariable = _variablenname + "." + bedvariable
+            bedvariable = variablenbereich + "." + bedvariable
             ' runvarnam and runvar share the same 1-based index.
             For zaehl = 1 To runvarzaehl
                 If runvarnam(zaehl) = bedvariable Then
@@ -59,12 +59,12 @@ Partial Public Class Form1
         If Val(bedwert2) <> 0 Then
             bwert2 = Val(bedwert2)
         Else
-            Dim _variablenname As Object
-            _variablenname = "global"
+            Dim variablenbereich As Object
+            variablenbereich = "global"
             If aktuellessub > 0 Then
-                _variablenname = ComboBox1.Items(aktuellessub)
+                variablenbereich = ComboBox1.Items(aktuellessub)
             End If
-            bedwert2 = _variablenname + "." + bedwert2
+            bedwert2 = variablenbereich + "." + bedwert2
 
             For zaehl = 1 To runvarzaehl
                 If runvarnam(zaehl) = bedwert2 Then
@@ -113,12 +113,12 @@ Partial Public Class Form1
         ' 0 wenn nicht vorhanden, 1 variable, 2 = direkter Wert
         Dim subvarparamanfangszahl(Val(runparamzahl)) As Object ' enthält den Anfangswert im Fall, dass das Ergebnis einer vorherigen
         ' Zeile gemeint ist.
-        Dim _subtagname As Object
-        _subtagname = "global"
+        Dim variablenbereich As Object
+        variablenbereich = "global"
         If aktuellessub > 0 Then
-            _subtagname = ComboBox1.Items(aktuellessub)
+            variablenbereich = ComboBox1.Items(aktuellessub)
         End If
-        Dim _praefix = _subtagname + "."
+        Dim _praefix = variablenbereich + "."
         For valis = 1 To Val(runparamzahl)
             subvarParamVorhanden(valis) = 0
 
@@ -187,11 +187,11 @@ Partial Public Class Form1
         If Debugmodus <> 0 Then
             Exit Sub
         End If
-        Dim _button1 As Button = sender
-        Dim icall As Object
+        Dim knopf As Button = sender
+        Dim teilname As Object
         ' Tag "Start" selects the entry "Start.Klick".
-        icall = _button1.Tag + ".Klick"
-        ComboBox1.SelectedItem = icall
+        teilname = knopf.Tag + ".Klick"
+        ComboBox1.SelectedItem = teilname
     End Sub
     ''' <summary>
     ''' Sums all parameters into the line's result, with the same "#n" and leading-digit rules as

@@ -33,7 +33,7 @@ Partial Public Class Form1
         ' x starts as an empty string. A source that is not found (unknown variable, REF without
         ' "#") leaves it empty, and the target still receives that empty string.
         m = "" : n = "" : e = "" : Dim x As Object = ""
-        Dim r, huhu, windex As Object
+        Dim r, variablenname, objektnummer As Object
         Dim v, w As Object
 
         ' The source must be resolved before the target branch runs, because the target only
@@ -43,9 +43,9 @@ Partial Public Class Form1
 
                 ' The value must contain a dot and is split at the first one, e.g. "Box1.Text"
                 ' gives v = "Box1" and w = "Text".
-                Dim IDX1 = InStr(runparamwert(2), ".")
-                v = Mid(runparamwert(2), 1, IDX1 - 1)
-                w = Mid(runparamwert(2), IDX1 + 1, Len(runparamwert(2)) - IDX1)
+                Dim punktstelle = InStr(runparamwert(2), ".")
+                v = Mid(runparamwert(2), 1, punktstelle - 1)
+                w = Mid(runparamwert(2), punktstelle + 1, Len(runparamwert(2)) - punktstelle)
                 Dim Index As Integer = 0
                 For g = 1 To objzaehler
                     If objname(g) = v Then
@@ -66,22 +66,21 @@ Partial Public Class Form1
                         Exit For
                     End If
                 Next
-                Dim windex1 As String = ""
-                Dim IndexOne As Double = 0
-                Dim nameString As String = ""
+                Dim gueltigeeigenschaft As String = ""
+                Dim typnummer As Double = 0
+                Dim eigenschaft As String = ""
                 ' Only rows 1 to 99 are searched. A property is accepted only if a row pairs this
                 ' type position with this exact property name.
                 For r = 1 To 99
-                    IndexOne = Val(OBJBIBVAR(r, 1))
-                    nameString = OBJBIBVAR(r, 2)
-                    If IndexOne = l And nameString = w Then
-                        windex1 = w
+                    typnummer = Val(OBJBIBVAR(r, 1))
+                    eigenschaft = OBJBIBVAR(r, 2)
+                    If typnummer = l And eigenschaft = w Then
+                        gueltigeeigenschaft = w
                         Exit For
                     End If
                 Next
-                If windex1 = "" Then
-                    huhu = "Parameter Object 1 not valid!"
-                    Fehlerlisteneintrag(huhu)
+                If gueltigeeigenschaft = "" Then
+                    Fehlerlisteneintrag("Parameter Object 1 not valid!")
                     Exit Sub
                 End If
                 Select Case p
@@ -142,19 +141,19 @@ Partial Public Class Form1
 
             Case "VAR"
                 Dim varindex As Integer = 0
-                Dim objindex As String = "global"
-                If aktuellessub > 0 Then objindex = ComboBox1.Items(aktuellessub)
+                Dim variablenbereich As String = "global"
+                If aktuellessub > 0 Then variablenbereich = ComboBox1.Items(aktuellessub)
                 ' Variables are stored under a scoped name, e.g. "global.Zaehler" outside a sub or
                 ' "<sub name>.Zaehler" inside one. Only the current scope is searched, with no
                 ' fallback to global.
-                huhu = objindex + "." + runparamwert(2)
+                variablenname = variablenbereich + "." + runparamwert(2)
                 For g = 1 To objzaehler
                     ' The name must also be registered as an object of type "Variable"; a runvar
                     ' entry alone is not enough.
                     If objname(g) = runparamwert(2) And objtyp(g) = "Variable" Then
-                        windex = g
+                        objektnummer = g
                         For h = 1 To runvarzaehl
-                            If huhu = runvarnam(h) Then
+                            If variablenname = runvarnam(h) Then
                                 varindex = h
                                 x = runvar(varindex)
                                 Exit For
@@ -171,17 +170,17 @@ Partial Public Class Form1
                 x = runparamwert(2)
 
             Case "REF"
-                Dim test As String
+                Dim anfangszeichen As String
                 ' Only values starting with "#" are references; anything else leaves x empty.
-                test = Mid(runparamwert(2), 1, 1)
-                If test = "#" Then
-                    Dim test3 As String
-                    test3 = Mid(runparamwert(2), 2, Len(runparamwert(2)) - 1)
-                    Dim hugo As Integer
+                anfangszeichen = Mid(runparamwert(2), 1, 1)
+                If anfangszeichen = "#" Then
+                    Dim verweistext As String
+                    verweistext = Mid(runparamwert(2), 2, Len(runparamwert(2)) - 1)
+                    Dim verweiszeile As Integer
                     ' Val reads leading digits only, so "#12" gives 12 and "#3a" gives 3. The
                     ' number indexes zeilenergebnisse directly.
-                    hugo = Val(test3)
-                    x = zeilenergebnisse(hugo)
+                    verweiszeile = Val(verweistext)
+                    x = zeilenergebnisse(verweiszeile)
                 End If
         End Select
 
@@ -189,9 +188,9 @@ Partial Public Class Form1
         Select Case runparam(1)
             Case "OBJVAR"
 
-                Dim IDX1 = InStr(runparamwert(1), ".")
-                n = Mid(runparamwert(1), 1, IDX1 - 1)
-                m = Mid(runparamwert(1), IDX1 + 1, Len(runparamwert(1)) - IDX1)
+                Dim punktstelle = InStr(runparamwert(1), ".")
+                n = Mid(runparamwert(1), 1, punktstelle - 1)
+                m = Mid(runparamwert(1), punktstelle + 1, Len(runparamwert(1)) - punktstelle)
                 Dim Index As Integer = 0
                 For g = 1 To objzaehler
                     If objname(g) = n Then
@@ -212,20 +211,19 @@ Partial Public Class Form1
                         Exit For
                     End If
                 Next
-                Dim windex1 As String = ""
-                Dim IndexOne As Double = 0
-                Dim nameString As String = ""
+                Dim gueltigeeigenschaft As String = ""
+                Dim typnummer As Double = 0
+                Dim eigenschaft As String = ""
                 For r = 1 To 99
-                    IndexOne = Val(OBJBIBVAR(r, 1))
-                    nameString = OBJBIBVAR(r, 2)
-                    If IndexOne = k And nameString = m Then
-                        windex1 = m
+                    typnummer = Val(OBJBIBVAR(r, 1))
+                    eigenschaft = OBJBIBVAR(r, 2)
+                    If typnummer = k And eigenschaft = m Then
+                        gueltigeeigenschaft = m
                         Exit For
                     End If
                 Next
-                If windex1 = "" Then
-                    huhu = "Parameter Object 1 not valid!"
-                    Fehlerlisteneintrag(huhu)
+                If gueltigeeigenschaft = "" Then
+                    Fehlerlisteneintrag("Parameter Object 1 not valid!")
                     Exit Sub
                 End If
                 Dim i2 As Integer = 0
@@ -289,16 +287,16 @@ Partial Public Class Form1
 
             Case "VAR"
                 Dim varindex As Integer = 0
-                Dim objindex As String = "global"
+                Dim variablenbereich As String = "global"
                 ' Writes use the same scoped name rule as reads, so a variable set inside a sub is
                 ' a different entry from "global.<name>".
-                If aktuellessub > 0 Then objindex = ComboBox1.Items(aktuellessub)
-                huhu = objindex + "." + runparamwert(1)
+                If aktuellessub > 0 Then variablenbereich = ComboBox1.Items(aktuellessub)
+                variablenname = variablenbereich + "." + runparamwert(1)
                 For g = 1 To objzaehler
                     If objname(g) = runparamwert(1) And objtyp(g) = "Variable" Then
-                        windex = g
+                        objektnummer = g
                         For h = 1 To runvarzaehl
-                            If huhu = runvarnam(h) Then
+                            If variablenname = runvarnam(h) Then
                                 varindex = h
                                 runvar(varindex) = x
                                 Exit For
