@@ -1,4 +1,4 @@
-''' <summary>Jobs 1 to 10: the chart, its elements and its parts.</summary>
+''' <summary>The chart, its elements and its parts.</summary>
 Public Class Ablaufplan
     <Fact>
     Sub Start_LiestBibliothekenUndLegtNummeriertesProjektAn()

@@ -1,4 +1,4 @@
-''' <summary>Jobs 11 and 12: a statement's definition boxes and a condition.</summary>
+''' <summary>A statement's definition boxes and a condition.</summary>
 Public Class Definitionen
     <Fact>
     Sub Definieren_MitBibliothek_WirdGespeichertUndWiedergeladen()

@@ -1,4 +1,4 @@
-''' <summary>Jobs 15 and 16: stepping a program into the run window.</summary>
+''' <summary>Stepping a program into the run window.</summary>
 Public Class Lauf
     Function Zweige(f As Form1, q As Integer) As String()
         Return Tabelle(f).First(Function(z) z.StartsWith(q & " FRAGE-START")).Split(" "c)

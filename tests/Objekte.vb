@@ -1,4 +1,4 @@
-''' <summary>Job 13: the Objects panel.</summary>
+''' <summary>The Objects panel.</summary>
 Public Class Objekte
     Function Zellen(f As Form1) As String()
         Dim l = CType(Feld(f, "objlistanz"), TextBox())

@@ -1,4 +1,4 @@
-''' <summary>Job 14: save, load and leave.</summary>
+''' <summary>Save, load and leave.</summary>
 Public Class Projekt
     <Fact>
     Sub Speichern_Verlassen_Laden()
